@@ -103,7 +103,7 @@ Friend Class modAddDatabase
             myCmd.Parameters.AddWithValue("@GlobalAttId", mvarID)
             ''For c_ID
             If Not Obj.aID Is Nothing Then
-                If Not (Obj.aID.ToString) Is Nothing Then
+                If (Obj.aID.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_ID", GetDatabaseValue(Obj.aID.ToString))
                     strColumnsList = strColumnsList & "c_ID,"
@@ -112,7 +112,7 @@ Friend Class modAddDatabase
             End If
             ''For c_Class
             If Not Obj.aClass Is Nothing Then
-                If Not (Obj.aClass.ToString) Is Nothing Then
+                If (Obj.aClass.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Class", GetDatabaseValue(Obj.aClass.ToString))
                     strColumnsList = strColumnsList & "c_Class,"
@@ -121,7 +121,7 @@ Friend Class modAddDatabase
             End If
             ''For c_Alias
             If Not Obj.aAlias Is Nothing Then
-                If Not (Obj.aAlias.ToString) Is Nothing Then
+                If (Obj.aAlias.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Alias", GetDatabaseValue(Obj.aAlias.ToString))
                     strColumnsList = strColumnsList & "c_Alias,"
@@ -130,7 +130,7 @@ Friend Class modAddDatabase
             End If
             ''For c_Key
             If Not Obj.aKey Is Nothing Then
-                If Not (Obj.aKey.ToString) Is Nothing Then
+                If (Obj.aKey.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Key", GetDatabaseValue(Obj.aKey.ToString))
                     strColumnsList = strColumnsList & "c_Key,"
@@ -139,7 +139,7 @@ Friend Class modAddDatabase
             End If
             ''For c_KeyCase
             If Not Obj.aKeyCase Is Nothing Then
-                If Not (Obj.aKeyCase.ToString) Is Nothing Then
+                If (Obj.aKeyCase.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_KeyCase", GetDatabaseValue(Obj.aKeyCase.ToString))
                     strColumnsList = strColumnsList & "c_KeyCase,"
@@ -148,7 +148,7 @@ Friend Class modAddDatabase
             End If
             ''For c_Type
             If Not Obj.aType Is Nothing Then
-                If Not (Obj.aType.ToString) Is Nothing Then
+                If (Obj.aType.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Type", GetDatabaseValue(Obj.aType.ToString))
                     strColumnsList = strColumnsList & "c_Type,"
@@ -157,7 +157,7 @@ Friend Class modAddDatabase
             End If
             ''For c_Subtype
             If Not Obj.aSubtype Is Nothing Then
-                If Not (Obj.aSubtype.ToString) Is Nothing Then
+                If (Obj.aSubtype.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Subtype", GetDatabaseValue(Obj.aSubtype.ToString))
                     strColumnsList = strColumnsList & "c_Subtype,"
@@ -166,7 +166,7 @@ Friend Class modAddDatabase
             End If
             ''For c_href
             If Not Obj.ahref Is Nothing Then
-                If Not (Obj.ahref.ToString) Is Nothing Then
+                If (Obj.ahref.ToString).Length > 0 Then
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_href", GetDatabaseValue(Obj.ahref.ToString))
                     strColumnsList = strColumnsList & "c_href,"
@@ -487,7 +487,7 @@ Friend Class modAddDatabase
         Dim strNewCreated As String = strPreviouslyCreated & "," & strPreviouslyCreatedBy
         ' The delete must come first because AddData throws when a Job row with this filing ID
         ' already exists. If AddData then fails, the old rows are already gone.
-        DeleteDataInMSAcessNewDesign(mvarFilingID, ObjConn)
+        Call New modGetDatabase().DeleteDataInMSAcessNewDesign(mvarFilingID, ObjConn)
         AddDataInMSAcessNewDesign(mvarFilingID, varxJobJob, ObjConn)
         Dim dtDateTime As DateTime = System.DateTime.Now
         Dim strArrTableNames As String() = strTableNames.Split(",")
