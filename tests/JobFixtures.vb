@@ -29,6 +29,7 @@ Module JobFixtures
             Dim objFile As New xAudioFilesAudioFile
             objFile.aID = "AF" & iFile
             objFile.aClass = "Primary"
+            objFile.aType = "wav"
             objFile.eDocumentID.vString = "DOC-" & iFile
             objFile.eID.vString = "ID-" & iFile
             objFile.ePath.vString = "/audio/" & iFile
