@@ -212,8 +212,7 @@ Module modxJob002VBn40a
                 Case "DOM"
                     Dim objDOM As New XmlDocument
                     objDOM.Load(strXmlPath)
-                    objDOM.Schemas = LoadSchemas(strSchemaLocation, Nothing)
-                    objDOM.Validate(Sub(sender As Object, e As ValidationEventArgs) If objResult Is Nothing Then objResult = e.Exception)
+                    objResult = ValidateReader(New XmlNodeReader(objDOM), LoadSchemas(strSchemaLocation, Nothing))
                 Case "SAX"
                     objResult = ValidateReader(XmlReader.Create(strXmlPath), LoadSchemas(strSchemaLocation, Nothing))
                 Case Else

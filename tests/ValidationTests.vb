@@ -39,6 +39,8 @@ Public Class ValidationTests
         Dim objInvalidJob As xJobJob = NewFullJob()
         objInvalidJob.eAudioFiles.eAudioFileCol(1).eSize.vPositiveInteger = 0
         objInvalidJob.Save(strInvalid)
+        Dim strUnqualified As String = Path.GetTempFileName()
+        File.WriteAllText(strUnqualified, "<Job ID=""J9""><Number>55</Number><DictatorName>Dr. S</DictatorName><Priority>1</Priority><AudioFiles><AudioFile><File>y.wav</File></AudioFile></AudioFiles></Job>")
         Dim objJob As New xJobJob
         Dim objException As XmlSchemaException = Nothing
 
@@ -47,6 +49,7 @@ Public Class ValidationTests
             Assert.Equal("Success", objException.Message)
             Assert.False(objJob.ValidateQuick(strInvalid, JobSchema, enumMethod, objException))
             Assert.Contains("'0'", objException.Message)
+            Assert.False(objJob.ValidateQuick(strUnqualified, JobSchema, enumMethod, objException))
             Assert.False(objJob.ValidateQuick(strValid, Path.Combine(SchemaFolder, "Missing.xsd"), enumMethod, objException))
         Next
         objJob.ValidateQuick(strInvalid, JobSchema, ValidateQuickMethod.SAX, objException)
