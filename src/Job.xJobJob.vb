@@ -114,6 +114,7 @@ Public Class xJobJob
 
     Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
         Dim uDOM As System.Xml.XmlDocument
+        Call DistroyContainerObjects()
         Try
             uDOM = mvarXMLDOM
             ' Replaces the whole document element. If objXMLNode is Nothing, the DOM is left
@@ -250,6 +251,7 @@ Public Class xJobJob
             Dim objModGetDatabase As New modGetDatabase
             ' Fills this instance from the record with key strID.
             objModGetDatabase.RetriveDataInMSAcessNewDesign(strID, Me, ObjConn)
+            If objModGetDatabase.strErrorMessage.Length > 0 Then Throw New System.Exception(objModGetDatabase.strErrorMessage)
             Return True
         Catch ex As Exception
             If RaiseError Then
@@ -260,12 +262,16 @@ Public Class xJobJob
         End Try
     End Function
     Public Function DeleteFromDatabase(ByVal strID As String, ByRef ObjConn As System.Data.OleDb.OleDbConnection, Optional ByVal RaiseError As Boolean = False) As Boolean
+        Dim objTransaction As System.Data.OleDb.OleDbTransaction = Nothing
         Try
             Dim objModGetDatabase As New modGetDatabase
+            objTransaction = ObjConn.BeginTransaction()
             ' Only the key and connection are needed. This instance is not read.
-            objModGetDatabase.DeleteDataInMSAcessNewDesign(strID, ObjConn)
+            objModGetDatabase.DeleteDataInMSAcessNewDesign(strID, ObjConn, objTransaction)
+            objTransaction.Commit()
             Return True
         Catch ex As Exception
+            If objTransaction IsNot Nothing Then objTransaction.Rollback()
             If RaiseError Then
                 Throw ex
             Else
@@ -446,7 +452,7 @@ Public Class xJobJob
 
         ocElements = mvarXMLElement.SelectNodes("./*")
 
-        For Each ocElement In ocElements
+        For Each ocElement In ocElements.Cast(Of System.Xml.XmlNode).ToList
             'hmm this seems too cute.  Better to reuse the
             'existing node instead of appending a new node each
             'time
@@ -462,7 +468,7 @@ Public Class xJobJob
             ' first.
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:Number", mvareNumber.ClsNamespace))
             For Each ocxAttrib In mvareNumber.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareNumber.xmlNode.ChildNodes
 
@@ -475,7 +481,7 @@ Public Class xJobJob
         If Not mvareDictatorName Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:DictatorName", mvareDictatorName.ClsNamespace))
             For Each ocxAttrib In mvareDictatorName.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareDictatorName.xmlNode.ChildNodes
 
@@ -486,7 +492,7 @@ Public Class xJobJob
         If Not mvareDictatorID Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:DictatorID", mvareDictatorID.ClsNamespace))
             For Each ocxAttrib In mvareDictatorID.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareDictatorID.xmlNode.ChildNodes
 
@@ -497,7 +503,7 @@ Public Class xJobJob
         If Not mvareMedicalRecordNumber Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:MedicalRecordNumber", mvareMedicalRecordNumber.ClsNamespace))
             For Each ocxAttrib In mvareMedicalRecordNumber.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareMedicalRecordNumber.xmlNode.ChildNodes
 
@@ -508,7 +514,7 @@ Public Class xJobJob
         If Not mvareServiceDate Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:ServiceDate", mvareServiceDate.ClsNamespace))
             For Each ocxAttrib In mvareServiceDate.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareServiceDate.xmlNode.ChildNodes
 
@@ -519,7 +525,7 @@ Public Class xJobJob
         If Not mvarePriority Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:Priority", mvarePriority.ClsNamespace))
             For Each ocxAttrib In mvarePriority.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvarePriority.xmlNode.ChildNodes
 
@@ -530,7 +536,7 @@ Public Class xJobJob
         If Not mvareAudioFiles Is Nothing Then
             oNewNode = Me.mvarXMLElement.AppendChild(Me.mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, "Job:AudioFiles", mvareAudioFiles.ClsNamespace))
             For Each ocxAttrib In mvareAudioFiles.xmlNode.Attributes
-                Call oNewNode.Attributes.setNamedItem(ocxAttrib.Clone)
+                Call oNewNode.Attributes.setNamedItem(Me.mvarXMLDOM.ImportNode(ocxAttrib, True))
             Next
             For Each ocNode In mvareAudioFiles.xmlNode.ChildNodes
 
@@ -764,8 +770,8 @@ Public Class xJobJob
             ' The attribute gets the value exactly as passed. The defaulting and slash rewrite
             ' below affect only the list entry.
             mvarXMLElement.setAttribute("xmlns:xsi", Value)
-            If Value Is Nothing And Value = "" Then
-                Value = "http: //www.w3.org/2001/XMLSchema-instance"
+            If Value Is Nothing Or Value = "" Then
+                Value = "http://www.w3.org/2001/XMLSchema-instance"
             End If
             If Value.Contains("\") Then
                 Value = Value.Replace("\", "/")
@@ -782,9 +788,9 @@ Public Class xJobJob
             ' When the attribute holds a "namespace location" pair, only the part from the last
             ' space on is returned, with the space included. Example: "ns a.xsd" gives " a.xsd".
             ' Without a space, the prefixed attribute name is read instead.
-            If xsiSchemaLocation.Length > 0 And xsiSchemaLocation.Contains(" ") Then
+            If xsiSchemaLocation.Length > 0 And xsiSchemaLocation.Trim.Contains(" ") Then
                 Dim strReturnschemaLocation As String
-                strReturnschemaLocation = xsiSchemaLocation.Trim.Substring(xsiSchemaLocation.LastIndexOf(" "))
+                strReturnschemaLocation = xsiSchemaLocation.Trim.Substring(xsiSchemaLocation.Trim.LastIndexOf(" "))
                 aSchemaLocation = strReturnschemaLocation
             Else
                 aSchemaLocation = mvarXMLElement.getAttribute("xsi:schemaLocation")
@@ -832,7 +838,7 @@ Public Class xJobJob
                 ' schemaLocation is already present.
                 xsiSchemaLocation = mvarXMLElement.getAttribute("schemaLocation", "http://www.w3.org/2001/XMLSchema-instance")
                 If xsiSchemaLocation.Length > 0 Then
-                    mvarXMLElement.removeAttribute("xmlns:xsi", "http://www.w3.org/2001/XMLSchema-instance")
+                    mvarXMLElement.removeAttribute("xmlns:xsi")
                     mvarXMLElement.removeAttribute("schemaLocation", "http://www.w3.org/2001/XMLSchema-instance")
                 End If
             End If
@@ -853,7 +859,7 @@ Public Class xJobJob
         End Get
         Set(ByVal Value As String)
             InitElement()
-            If Value Is Nothing And Value = "" Then
+            If Value Is Nothing Or Value = "" Then
                 Value = mvarNamespace
             End If
             If Value.Contains("\") Then

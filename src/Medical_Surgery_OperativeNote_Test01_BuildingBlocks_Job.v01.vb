@@ -164,7 +164,7 @@ Public Class xAudioFileDuration
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
-        For Each oNode In oNodeList
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(oNode)
         Next
 
@@ -324,12 +324,11 @@ Public Class xAudioFileDuration
         Set(ByVal Value As [Nullable](Of Long))
             Call InitElement()
             If mvarIsEmpty = True Then
-                ' Value.Value throws when Value is Nothing, so this setter needs a number and
-                ' cannot be used to clear the content. Example: 120 is stored as the text
-                ' "120", replacing all existing children.
-                mvarXMLElement.InnerXml = CStr(Value.Value)
+                ' Nothing clears the content. Example: 120 is stored as the text "120",
+                ' replacing all existing children.
+                mvarXMLElement.InnerXml = Value.ToString
             Else
-                mvarXMLElement.InnerText = CStr(Value.Value)
+                mvarXMLElement.InnerText = Value.ToString
             End If
 
             ' The content is recorded under "vPositiveInteger" with the Nullable value as
@@ -484,7 +483,7 @@ Public Class xAudioFileFile
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
-        For Each oNode In oNodeList
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(oNode)
         Next
 
@@ -789,7 +788,7 @@ Public Class xJobNumber
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
-        For Each oNode In oNodeList
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(oNode)
         Next
 
@@ -932,12 +931,11 @@ Public Class xJobNumber
         Set(ByVal Value As [Nullable](Of Long))
             Call InitElement()
             If mvarIsEmpty = True Then
-                ' Value.Value throws when Value is Nothing, so this setter needs a number and
-                ' cannot be used to clear the content. Example: 120 is stored as the text
-                ' "120", replacing all existing children.
-                mvarXMLElement.InnerXml = CStr(Value.Value)
+                ' Nothing clears the content. Example: 120 is stored as the text "120",
+                ' replacing all existing children.
+                mvarXMLElement.InnerXml = Value.ToString
             Else
-                mvarXMLElement.InnerText = CStr(Value.Value)
+                mvarXMLElement.InnerText = Value.ToString
             End If
 
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("vPositiveInteger", Value))

@@ -26,6 +26,11 @@ Friend Class modAddDatabase
     Private iAudioFileCounter As Integer = 0
     Private iAttCounter As Integer = 0
     ''' <summary>
+    ''' The update's transaction, which every command of the delete and re-insert carries; Nothing
+    ''' outside an update.
+    ''' </summary>
+    Private mvarTransaction As System.Data.OleDb.OleDbTransaction
+    ''' <summary>
     ''' Allows one or more letters, digits, underscores, spaces and dots. A mismatch throws instead
     ''' of returning False, so callers only ever see True.
     ''' </summary>
@@ -85,8 +90,8 @@ Friend Class modAddDatabase
     End Function
     ''' <summary>
     ''' Obj is late bound and must expose xmlNode and the a* members used below; otherwise the
-    ''' exception is caught and "" is returned. Returns the new GlobalAttId, or "" when no attribute
-    ''' was present or the insert failed. Callers store that "" as the link.
+    ''' exception is caught, its message is appended to strErrorMessage and "" is returned. Returns
+    ''' the new GlobalAttId, or "" when no attribute was present or the insert failed.
     ''' </summary>
     Public Function AddGlogalAttributes(ByVal Obj As Object, ByVal ObjConn As System.Data.OleDb.OleDbConnection, ByVal mvarParentID As String) As String
         Try
@@ -180,6 +185,7 @@ Friend Class modAddDatabase
                 strAppend = strAppend & strColumnsList.Substring(0, strColumnsList.Length - 1) & strValueList.Substring(0, strValueList.Length - 1) & ")"
                 myCmd.CommandText = strAppend
                 myCmd.Connection = ObjConn
+                myCmd.Transaction = mvarTransaction
                 myCmd.ExecuteNonQuery()
                 iAttCounter = iAttCounter + 1
             Else
@@ -187,6 +193,7 @@ Friend Class modAddDatabase
             End If
             AddGlogalAttributes = mvarID
         Catch ex As Exception
+            strErrorMessage = strErrorMessage & System.Environment.NewLine & ex.Message
             AddGlogalAttributes = ""
         End Try
     End Function
@@ -214,6 +221,7 @@ Friend Class modAddDatabase
                 strSQLInsert = "Insert into [AudioFiles]([Job],[AudioFiles],g_AudioFiles_ID)" & _
                                "values (?,?,?)"
                 myCmd = New System.Data.OleDb.OleDbCommand(strSQLInsert, ObjConn)
+                myCmd.Transaction = mvarTransaction
                 myCmd.Parameters.AddWithValue("@Job", JobID)
                 myCmd.Parameters.AddWithValue("@AudioFiles", AudioFilesID)
                 myCmd.Parameters.AddWithValue("@g_AudioFiles_ID", strGAttAudioFilesID)
@@ -221,6 +229,7 @@ Friend Class modAddDatabase
                 ''2) Create record in table as [Job_AudioFiles]
                 strSQLInsert = "insert into [Job_AudioFiles]([Job],[AudioFiles]) values(?,?)"
                 myCmd = New System.Data.OleDb.OleDbCommand(strSQLInsert, ObjConn)
+                myCmd.Transaction = mvarTransaction
                 myCmd.Parameters.AddWithValue("@Job", JobID)
                 myCmd.Parameters.AddWithValue("@AudioFiles", AudioFilesID)
                 myCmd.ExecuteNonQuery()
@@ -238,6 +247,7 @@ Friend Class modAddDatabase
                                                 "([Job],[AudioFile],c_DocumentID,g_DocumentID_ID,c_ID,g_ID_ID,c_Path,g_Path_ID,c_DictationDate,g_DictationDate_ID,c_DictationTime,g_DictationTime_ID,c_Size,a_SizeUnit,g_Size_ID,c_Duration,a_DurationUnit,g_Duration_ID,c_File,g_File_ID,g_AudioFile_ID)" & _
                                                 "values (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
                         myCmd = New System.Data.OleDb.OleDbCommand(strSQLInsert, ObjConn)
+                        myCmd.Transaction = mvarTransaction
                         ' Parameters bind by position, so this order must match the 21-column list
                         ' above exactly. Each AddGlogalAttributes call also inserts its
                         ' Attribute_Global row while the command is being built.
@@ -266,6 +276,7 @@ Friend Class modAddDatabase
                         ''4) Create record in Table Name as AudioFiles_AudioFile
                         strSQLInsert = "insert into [AudioFiles_AudioFile]([Job],[AudioFiles],[AudioFile]) values(?,?,?)"
                         myCmd = New System.Data.OleDb.OleDbCommand(strSQLInsert, ObjConn)
+                        myCmd.Transaction = mvarTransaction
                         myCmd.Parameters.AddWithValue("@Job", JobID)
                         myCmd.Parameters.AddWithValue("@AudioFiles", AudioFilesID)
                         myCmd.Parameters.AddWithValue("@AudioFile", AudioFileID)
@@ -277,10 +288,10 @@ Friend Class modAddDatabase
             xJb_AdFls = Nothing
             xJb = Nothing
         Catch ex As Exception
-            ' The exception is not rethrown; only its stack trace is appended. Callers must
-            ' inspect strErrorMessage to notice a partial AudioFiles insert, and rows inserted
-            ' before the failure are not removed here.
-            strErrorMessage = strErrorMessage & System.Environment.NewLine & ex.StackTrace
+            ' The exception is not rethrown; its message and stack trace are appended. Callers
+            ' must inspect strErrorMessage to notice a partial AudioFiles insert, and rows
+            ' inserted before the failure are not removed here.
+            strErrorMessage = strErrorMessage & System.Environment.NewLine & ex.Message & System.Environment.NewLine & ex.StackTrace
         End Try
     End Sub
     Private Sub AddData(ByVal mvarFilingID As String, _
@@ -309,6 +320,7 @@ Friend Class modAddDatabase
                     If CheckIDValue(mvarFilingID) Then
                         strSQL = "Select * from [Job] where [Job]=?"
                         myCmd = New System.Data.OleDb.OleDbCommand(strSQL, ObjConn)
+                        myCmd.Transaction = mvarTransaction
                         myCmd.Parameters.AddWithValue("@Job", mvarFilingID)
                         myDA = New System.Data.OleDb.OleDbDataAdapter(myCmd)
                         myDA.Fill(mvarDs)
@@ -334,6 +346,7 @@ Friend Class modAddDatabase
         strSQLInsert = "Insert into [Job]([Job],p_SchemaLocation,c_Number,g_Number_ID,c_DictatorName,g_DictatorName_ID,c_DictatorID,g_DictatorID_ID,c_MedicalRecordNumber,a_PatientID,a_First,a_Middle,a_Last,a_Suffix,g_MedicalRecordNumber_ID,c_ServiceDate,g_ServiceDate_ID,c_Priority,g_Priority_ID,g_Job_ID)" & _
                         "values (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
         myCmd = New System.Data.OleDb.OleDbCommand(strSQLInsert, ObjConn)
+        myCmd.Transaction = mvarTransaction
         ' Parameters bind by position and must follow the 20-column list above. Each
         ' AddGlogalAttributes call writes its Attribute_Global row before the Job row itself is
         ' inserted.
@@ -437,6 +450,7 @@ Friend Class modAddDatabase
                 End If
                 strSQL = strSQL & " WHERE  [Job] =?"
                 Dim myCmd As New System.Data.OleDb.OleDbCommand(strSQL, ObjConn)
+                myCmd.Transaction = mvarTransaction
                 ' Parameters are added only when the SQL holds ? placeholders, keeping the count
                 ' matched. Created must come before CreatedBy, and both before Job.
                 If strCreatedby.Length > 0 Then
@@ -486,9 +500,21 @@ Friend Class modAddDatabase
         ' splits apart.
         Dim strNewCreated As String = strPreviouslyCreated & "," & strPreviouslyCreatedBy
         ' The delete must come first because AddData throws when a Job row with this filing ID
-        ' already exists. If AddData then fails, the old rows are already gone.
-        Call New modGetDatabase().DeleteDataInMSAcessNewDesign(mvarFilingID, ObjConn)
-        AddDataInMSAcessNewDesign(mvarFilingID, varxJobJob, ObjConn)
+        ' already exists. If the delete or AddData fails, the transaction is rolled back and the
+        ' old rows stay.
+        mvarTransaction = ObjConn.BeginTransaction()
+        Try
+            Call New modGetDatabase().DeleteDataInMSAcessNewDesign(mvarFilingID, ObjConn, mvarTransaction)
+            AddDataInMSAcessNewDesign(mvarFilingID, varxJobJob, ObjConn)
+            If strErrorMessage.Length > 0 Then Throw New Exception(strErrorMessage)
+            InsertCreatedAndCreatedByRecordInMSAcessNewDesign(mvarFilingID, ObjConn, strNewCreated)
+            mvarTransaction.Commit()
+        Catch ex As Exception
+            mvarTransaction.Rollback()
+            Throw
+        Finally
+            mvarTransaction = Nothing
+        End Try
         Dim dtDateTime As DateTime = System.DateTime.Now
         Dim strArrTableNames As String() = strTableNames.Split(",")
         For Each sTableName As String In strArrTableNames

@@ -347,10 +347,10 @@ ByRef ObjConn As OleDbConnection)
             ObjJobJob = Nothing
 
         Catch objException As Exception
-            ' Only the stack trace is appended, not the exception message. The error is not
-            ' rethrown, so the caller must check strErrorMessage. The field is never cleared here
-            ' and keeps growing across calls.
-            strErrorMessage = strErrorMessage & System.Environment.NewLine & objException.StackTrace
+            ' The message and stack trace are appended. The error is not rethrown, so the caller
+            ' must check strErrorMessage. The field is never cleared here and keeps growing across
+            ' calls.
+            strErrorMessage = strErrorMessage & System.Environment.NewLine & objException.Message & System.Environment.NewLine & objException.StackTrace
         End Try
 
     End Sub
@@ -487,7 +487,7 @@ ByRef ObjConn As OleDbConnection)
     ''' <param name="ObjConn">ObjConn.</param>
     ''' </summary>
     Public Sub DeleteDataInMSAcessNewDesign(ByVal mvarFilingID As String, _
-            ByRef ObjConn As OleDbConnection)
+            ByRef ObjConn As OleDbConnection, Optional ByVal objTransaction As OleDbTransaction = Nothing)
         ' The trailing comma yields an empty last entry, which the Length check skips.
         Dim strQuery As String = "Job,AudioFiles,AudioFile,AudioFiles_AudioFile,Job_AudioFiles,Attribute_Global,"
         Dim ary As String() = strQuery.Split(","c)
@@ -499,24 +499,29 @@ ByRef ObjConn As OleDbConnection)
                     ' Attribute_Global rows have no Job column, so they are matched by a
                     ' GlobalAttId prefix. Through OLE DB, "%" matches any run of characters and
                     ' "_" matches any single character.
-                    strQuery = "Delete * from [" & term & "] where  GlobalAttId like ?"
-                    ' Every GlobalAttId starting with this FilingID is deleted. For example, "J1"
-                    ' also matches "J10…". An underscore in the FilingID matches any one
-                    ' character. A Nothing or "" FilingID gives "%", which matches every row, so
-                    ' callers must pass a non-empty FilingID.
+                    strQuery = "Delete * from [" & term & "] where  GlobalAttId like ?" & _
+                               " and not exists (select * from [Job] where GlobalAttId in (g_Job_ID,g_Number_ID,g_DictatorName_ID,g_DictatorID_ID,g_MedicalRecordNumber_ID,g_ServiceDate_ID,g_Priority_ID))" & _
+                               " and not exists (select * from [AudioFiles] where GlobalAttId = g_AudioFiles_ID)" & _
+                               " and not exists (select * from [AudioFile] where GlobalAttId in (g_AudioFile_ID,g_DocumentID_ID,g_ID_ID,g_Path_ID,g_DictationDate_ID,g_DictationTime_ID,g_Size_ID,g_Duration_ID,g_File_ID))"
+                    ' This table comes last, so this FilingID's own rows elsewhere are gone and a
+                    ' GlobalAttId still named there belongs to another filing and stays. For
+                    ' example, "J1" also matches "J10…", and an underscore in the FilingID matches
+                    ' any one character, but the rows that "J10" names are kept. A Nothing or ""
+                    ' FilingID gives "%", which matches every row that no filing names.
                     strValue = mvarFilingID & "%"
                 Else
                     strQuery = "Delete * from [" & term & "] where  Job =?"
                     strValue = If(mvarFilingID, "")
                 End If
                 Dim cmdDeletecontent As New OleDbCommand(strQuery, ObjConn)
+                cmdDeletecontent.Transaction = objTransaction
                 cmdDeletecontent.Parameters.AddWithValue("?", strValue)
-                ' A failed delete is ignored and the loop moves on to the next table. There is no
-                ' transaction, so some tables can be cleared while others keep their rows.
+                ' A failed delete is passed on, and the caller's transaction brings back the rows
+                ' already deleted.
                 Try
                     cmdDeletecontent.ExecuteNonQuery()
                 Catch objException As Exception
-
+                    Throw
                 End Try
             End If
         Next

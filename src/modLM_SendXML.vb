@@ -40,14 +40,13 @@ Module modLM_SendXML
 
                     'read the myXML Document object to the strXML variable
                     strXML = xmlDOM.InnerXml
-                    Dim encoding As New ASCIIEncoding
-                    ' ASCII encoding turns any non-ASCII character into '?'. Each character
-                    ' becomes exactly one byte, so ContentLength from the string length matches
-                    ' the body.
+                    Dim encoding As New UTF8Encoding
+                    ' A character outside ASCII takes more than one byte, so ContentLength comes
+                    ' from the bytes, not from the string length.
                     ByteXML = encoding.GetBytes(strXML)
 
                     HttpWReq.ContentType = "text/xml"
-                    HttpWReq.ContentLength = strXML.Length
+                    HttpWReq.ContentLength = ByteXML.Length
 
                     'Write the xml to the httpwebrequest stream
                     Post = HttpWReq.GetRequestStream
@@ -57,27 +56,28 @@ Module modLM_SendXML
                     Post.Close()
                     'Create a response object, check the status 
 
-                    Dim HttpWResp As HttpWebResponse = CType(HttpWReq.GetResponse(), HttpWebResponse)
+                    Using HttpWResp As HttpWebResponse = CType(HttpWReq.GetResponse(), HttpWebResponse)
 
-                    Select Case HttpWResp.StatusCode
-                        Case System.Net.HttpStatusCode.OK
-                            SendXMLToURL = CStr(200)
-                        Case System.Net.HttpStatusCode.NotFound
-                            Throw New Exception(HttpWResp.StatusDescription)
-                        Case System.Net.HttpStatusCode.MethodNotAllowed
-                            Throw New Exception(HttpWResp.StatusDescription)
-                        Case System.Net.HttpStatusCode.ProxyAuthenticationRequired
-                            Throw New Exception(HttpWResp.StatusDescription)
-                        Case System.Net.HttpStatusCode.InternalServerError
-                            Throw New Exception("Some error occurred at the web server")
-                        Case 12007
-                            Throw New Exception("Server could not be contacted")
-                        Case 12029
-                            Throw New Exception("User might not be connected to Internet/LAN")
-                        Case Else
-                            Throw New Exception("XML could not be sent. Please make sure that you are connected to the Internet")
+                        Select Case HttpWResp.StatusCode
+                            Case System.Net.HttpStatusCode.OK
+                                SendXMLToURL = CStr(200)
+                            Case System.Net.HttpStatusCode.NotFound
+                                Throw New Exception(HttpWResp.StatusDescription)
+                            Case System.Net.HttpStatusCode.MethodNotAllowed
+                                Throw New Exception(HttpWResp.StatusDescription)
+                            Case System.Net.HttpStatusCode.ProxyAuthenticationRequired
+                                Throw New Exception(HttpWResp.StatusDescription)
+                            Case System.Net.HttpStatusCode.InternalServerError
+                                Throw New Exception("Some error occurred at the web server")
+                            Case 12007
+                                Throw New Exception("Server could not be contacted")
+                            Case 12029
+                                Throw New Exception("User might not be connected to Internet/LAN")
+                            Case Else
+                                Throw New Exception("XML could not be sent. Please make sure that you are connected to the Internet")
 
-                    End Select
+                        End Select
+                    End Using
                 Catch ex As Exception
                     Throw ex
 

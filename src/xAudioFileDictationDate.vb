@@ -131,7 +131,7 @@ Public Class xAudioFileDictationDate
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll
+        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(iPropertyNode)
         Next
 

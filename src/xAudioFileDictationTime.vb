@@ -127,7 +127,7 @@ Public Class xAudioFileDictationTime
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll
+        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(iPropertyNode)
         Next
 

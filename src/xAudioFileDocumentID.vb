@@ -113,7 +113,7 @@ Public Class xAudioFileDocumentID
         'Delete child nodes of the instanciated class element
         objNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each objNode In objNodeList
+        For Each objNode In objNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(objNode)
         Next
 

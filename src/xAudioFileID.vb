@@ -112,7 +112,7 @@ Public Class xAudioFileID
         'Delete child nodes of the instanciated class element
         objNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each objNode In objNodeList
+        For Each objNode In objNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(objNode)
         Next
 

@@ -126,7 +126,7 @@ Public Class xAudioFileSize
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll
+        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(iPropertyNode)
         Next
 
@@ -331,9 +331,9 @@ Public Class xAudioFileSize
 
             'Write node.
             If mvarIsEmpty Then
-                mvarXMLElement.InnerXml = Value.Value
+                mvarXMLElement.InnerXml = Value.ToString
             Else
-                mvarXMLElement.InnerText = Value.Value
+                mvarXMLElement.InnerText = Value.ToString
             End If
 
             ' Logs the Nullable itself, not the written text.

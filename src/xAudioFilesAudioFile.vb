@@ -107,7 +107,7 @@ Public Class xAudioFilesAudioFile
         Dim objXMLNodeList As Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
         Dim objXMLNode As System.Xml.XmlNode
         Dim objXMLAttribute As System.Xml.XmlAttribute
-        For Each objXMLNode In objXMLNodeList
+        For Each objXMLNode In objXMLNodeList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(objXMLNode)
         Next
         objXMLNodeList = Nothing
@@ -120,7 +120,7 @@ Public Class xAudioFilesAudioFile
             ' part's own ClsNamespace.
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:DocumentID", mvareDocumentID.ClsNamespace))
             For Each objXMLAttribute In mvareDocumentID.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareDocumentID.xmlNode.ChildNodes
                 ' Child nodes belong to the part's own document, so they are imported into
@@ -132,7 +132,7 @@ Public Class xAudioFilesAudioFile
         If mvareID IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:ID", mvareID.ClsNamespace))
             For Each objXMLAttribute In mvareID.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareID.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -142,7 +142,7 @@ Public Class xAudioFilesAudioFile
         If mvarePath IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:Path", mvarePath.ClsNamespace))
             For Each objXMLAttribute In mvarePath.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvarePath.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -152,7 +152,7 @@ Public Class xAudioFilesAudioFile
         If mvareDictationDate IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:DictationDate", mvareDictationDate.ClsNamespace))
             For Each objXMLAttribute In mvareDictationDate.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareDictationDate.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -162,7 +162,7 @@ Public Class xAudioFilesAudioFile
         If mvareDictationTime IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:DictationTime", mvareDictationTime.ClsNamespace))
             For Each objXMLAttribute In mvareDictationTime.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareDictationTime.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -172,7 +172,7 @@ Public Class xAudioFilesAudioFile
         If mvareSize IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:Size", mvareSize.ClsNamespace))
             For Each objXMLAttribute In mvareSize.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareSize.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -182,7 +182,7 @@ Public Class xAudioFilesAudioFile
         If mvareDuration IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:Duration", mvareDuration.ClsNamespace))
             For Each objXMLAttribute In mvareDuration.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareDuration.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -192,7 +192,7 @@ Public Class xAudioFilesAudioFile
         If mvareFile IsNot Nothing Then
             objXMLParentNode = mvarXMLElement.appendChild(mvarXMLDOM.CreateNode(Xml.XmlNodeType.Element, "AudioFile:File", mvareFile.ClsNamespace))
             For Each objXMLAttribute In mvareFile.xmlNode.Attributes
-                objXMLParentNode.Attributes.SetNamedItem(objXMLAttribute.Clone)
+                objXMLParentNode.Attributes.SetNamedItem(mvarXMLDOM.ImportNode(objXMLAttribute, True))
             Next
             For Each objXMLNode In mvareFile.xmlNode.ChildNodes
                 objXMLParentNode.appendChild(mvarXMLDOM.ImportNode(objXMLNode.cloneNode(True), True))
@@ -205,8 +205,8 @@ Public Class xAudioFilesAudioFile
     ''' <summary>
     ''' Only direct children are searched, and the AudioFile prefix must be registered in
     ''' modxJob002VBn40a.NSManager. If a name occurs more than once, only the first match is
-    ''' read. A part that is absent from the new XML keeps its earlier object, so values from a
-    ''' previous load survive.
+    ''' read. A part that is absent from the new XML is dropped, so no value from a previous load
+    ''' survives.
     ''' </summary>
     Private Sub LoadNodes()
         mvarXMLElement = mvarXMLDOM.DocumentElement
@@ -222,6 +222,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareDocumentID.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareDocumentID = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:ID", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -230,6 +232,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareID.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareID = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:Path", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -238,6 +242,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvarePath.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvarePath = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:DictationDate", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -246,6 +252,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareDictationDate.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareDictationDate = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:DictationTime", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -254,6 +262,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareDictationTime.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareDictationTime = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:Size", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -262,6 +272,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareSize.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareSize = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:Duration", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -270,6 +282,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareDuration.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareDuration = Nothing
             End If
             objXMLNode = .SelectSingleNode("AudioFile:File", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -278,6 +292,8 @@ Public Class xAudioFilesAudioFile
                 End If
                 mvareFile.LoadXMLNode(objXMLNode)
                 objXMLNode = Nothing
+            Else
+                mvareFile = Nothing
             End If
         End With
         objXMLNodeList = Nothing

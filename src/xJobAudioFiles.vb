@@ -92,7 +92,7 @@ Public Class xJobAudioFiles
         Dim oAttAttribute As System.Xml.XmlAttribute
         InitElement()
         Dim oList As xmlNodeList = mvarXMLElement.SelectNodes("./*")
-        For Each oNode In oList
+        For Each oNode In oList.Cast(Of System.Xml.XmlNode).ToList
             mvarXMLElement.RemoveChild(oNode)
         Next
         oList = Nothing
@@ -116,6 +116,7 @@ Public Class xJobAudioFiles
         mvarXMLElement = mvarXMLDOM.DocumentElement
         Dim objChildNodeList As System.Xml.XmlNodeList
         Dim objChildNode As xmlNode
+        mvareAudioFileCol = Nothing
         With mvarXMLElement
             ' Only children matching the AudioFiles-prefixed name as resolved through NSManager
             ' are loaded into the collection.

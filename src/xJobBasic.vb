@@ -112,7 +112,7 @@ Public Sub New()
             Dim objChild As System.Xml.XmlNode
             Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
-                For Each objChild In objChildren
+                For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing
@@ -371,7 +371,7 @@ Public Sub New()
             Dim objChild As System.Xml.XmlNode
             Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
-                For Each objChild In objChildren
+                For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing
@@ -621,7 +621,7 @@ Public Sub New()
             Dim objChild As System.Xml.XmlNode
             Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
-                For Each objChild In objChildren
+                For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing

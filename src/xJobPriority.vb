@@ -99,7 +99,7 @@ Public Class xJobPriority
 
 		InitElement()
 		CurChildNodes = mvarXMLElement.SelectNodes("./*")
-		For Each curChildNode In CurChildNodes
+		For Each curChildNode In CurChildNodes.Cast(Of System.Xml.XmlNode).ToList
 			mvarXMLElement.RemoveChild(curChildNode)
 		Next
 

@@ -101,7 +101,7 @@ Public Class xJobServiceDate
 
 		InitElement()
 		CurChildNodes = mvarXMLElement.SelectNodes("./*")
-		For Each curChildNode In CurChildNodes
+		For Each curChildNode In CurChildNodes.Cast(Of System.Xml.XmlNode).ToList
 			mvarXMLElement.RemoveChild(curChildNode)
 		Next
 

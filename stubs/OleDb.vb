@@ -7,6 +7,7 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
     Public Class OleDbConnection
         Friend mvarConnection As SqliteConnection
+        Friend mvarTransaction As OleDbTransaction
         Public Sub New(ByVal connectionString As String)
             Dim objSource As New Common.DbConnectionStringBuilder
             Dim objTarget As New Common.DbConnectionStringBuilder
@@ -19,6 +20,23 @@ Namespace Global.System.Data.OleDb
         End Sub
         Public Sub Close()
             mvarConnection.Close()
+        End Sub
+        Public Function BeginTransaction() As OleDbTransaction
+            mvarTransaction = New OleDbTransaction With {.mvarConnection = Me, .mvarTransaction = mvarConnection.BeginTransaction()}
+            Return mvarTransaction
+        End Function
+    End Class
+
+    Public Class OleDbTransaction
+        Friend mvarConnection As OleDbConnection
+        Friend mvarTransaction As SqliteTransaction
+        Public Sub Commit()
+            mvarTransaction.Commit()
+            mvarConnection.mvarTransaction = Nothing
+        End Sub
+        Public Sub Rollback()
+            mvarTransaction.Rollback()
+            mvarConnection.mvarTransaction = Nothing
         End Sub
     End Class
 
@@ -36,6 +54,7 @@ Namespace Global.System.Data.OleDb
         Private mvarParameters As New OleDbParameterCollection
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
+        Public Property Transaction As OleDbTransaction
         Public Sub New()
         End Sub
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
@@ -48,6 +67,8 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
         Friend Function CreateSqliteCommand() As SqliteCommand
+            ' As in OLE DB, a command on a connection with a pending transaction must carry it.
+            If Transaction IsNot Connection.mvarTransaction Then Throw New InvalidOperationException("The command's Transaction is not the connection's pending transaction.")
             ' "Delete * from" is Access's form of "Delete from".
             Dim strSql As String = Text.RegularExpressions.Regex.Replace(CommandText, "^\s*Delete\s+\*\s+from\b", "Delete from", Text.RegularExpressions.RegexOptions.IgnoreCase)
             Dim objCommand As New SqliteCommand(strSql, Connection.mvarConnection)

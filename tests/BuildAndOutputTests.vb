@@ -22,6 +22,13 @@ Public Class BuildAndOutputTests
         Assert.Equal({"DocumentID", "ID", "Path", "DictationDate", "DictationTime", "Size", "Duration", "File"},
                      objFiles(0).ChildNodes.Cast(Of XmlNode).Select(Function(n) n.LocalName).ToArray())
         Assert.Equal("KB", objJob.xmlNode.SelectSingleNode("Job:AudioFiles/AudioFiles:AudioFile/AudioFile:Size/@Unit", objNSM).Value)
+
+        ' A part's attributes are copied into the parent's own document, and Nothing clears a number.
+        Assert.Same(objJob.xmlNode.OwnerDocument, objJob.xmlNode.SelectSingleNode("Job:MedicalRecordNumber/@First", objNSM).OwnerDocument)
+        Dim objFile As xAudioFilesAudioFile = objJob.eAudioFiles.eAudioFileCol(1)
+        Assert.Same(objFile.xmlNode.OwnerDocument, objFile.xmlNode.SelectSingleNode("AudioFile:Size/@Unit", objNSM).OwnerDocument)
+        objFile.eSize.vPositiveInteger = Nothing
+        Assert.Null(objFile.eSize.vPositiveInteger)
     End Sub
 
     <Fact>

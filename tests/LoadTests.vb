@@ -23,6 +23,21 @@ Public Class LoadTests
             Assert.Equal(enumShape, objJob.OutputXML)
             Assert.Equal(strXML, objJob.GetXmlDOM.OuterXml)
         Next
+
+        ' Loading a node again replaces what the job and its audio files held before.
+        Dim objReloaded As xJobJob = NewFullJob()
+        objReloaded.eAudioFiles.LoadXMLNode(objReloaded.eAudioFiles.xmlNode)
+        Assert.Equal(2L, objReloaded.eAudioFiles.eAudioFileCol.Count)
+        Dim objFile As xAudioFilesAudioFile = objReloaded.eAudioFiles.eAudioFileCol(1)
+        Dim objFileOnly As New XmlDocument
+        objFileOnly.LoadXml("<AudioFiles:AudioFile xmlns:AudioFiles=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/Test01/BuildingBlocks/AudioFiles/02/""" &
+                            " xmlns:AudioFile=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/Test01/BuildingBlocks/AudioFile/02/""><AudioFile:File>x.wav</AudioFile:File></AudioFiles:AudioFile>")
+        Assert.True(objFile.LoadXMLNode(objFileOnly.DocumentElement))
+        Assert.Equal(objFileOnly.DocumentElement.OuterXml, objFile.xmlNode.OuterXml)
+        Dim objOther As New XmlDocument
+        objOther.LoadXml("<Job:Job xmlns:Job=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/Test01/BuildingBlocks/Job/01/""><Job:Number>7</Job:Number></Job:Job>")
+        Assert.True(objReloaded.LoadXMLNode(objOther.DocumentElement))
+        Assert.Equal(objOther.DocumentElement.OuterXml, objReloaded.xmlNode.OuterXml)
     End Sub
 
     <Fact>

@@ -10,17 +10,23 @@ Public Class SendTests
     End Function
 
     ''' <summary>
-    ''' Answers one request with iStatus and returns what it received: method, content type and body.
+    ''' Answers iRequests requests with iStatus and a short body, and returns what the last one
+    ''' received: method, content type and body.
     ''' </summary>
-    Private Function Listen(ByVal strUrl As String, ByVal iStatus As Integer) As Threading.Tasks.Task(Of String())
+    Private Function Listen(ByVal strUrl As String, ByVal iStatus As Integer, Optional ByVal iRequests As Integer = 1) As Threading.Tasks.Task(Of String())
         Dim objListener As New HttpListener
         objListener.Prefixes.Add(strUrl)
         objListener.Start()
         Return Threading.Tasks.Task.Run(Function()
-                                             Dim objContext As HttpListenerContext = objListener.GetContext()
-                                             Dim strBody As String = New StreamReader(objContext.Request.InputStream).ReadToEnd()
-                                             objContext.Response.StatusCode = iStatus
-                                             objContext.Response.Close()
+                                             Dim objContext As HttpListenerContext = Nothing
+                                             Dim strBody As String = ""
+                                             For iRequest As Integer = 1 To iRequests
+                                                 objContext = objListener.GetContext()
+                                                 strBody = New StreamReader(objContext.Request.InputStream).ReadToEnd()
+                                                 objContext.Response.StatusCode = iStatus
+                                                 objContext.Response.OutputStream.Write({79, 75}, 0, 2)
+                                                 objContext.Response.Close()
+                                             Next
                                              objListener.Stop()
                                              Return {objContext.Request.HttpMethod, objContext.Request.ContentType, strBody}
                                          End Function)
@@ -29,9 +35,15 @@ Public Class SendTests
     <Fact>
     Public Sub SendPostsTheJobAsXml()
         Dim strUrl As String = "http://127.0.0.1:" & FreePort() & "/jobs/"
-        Dim objReceived As Threading.Tasks.Task(Of String()) = Listen(strUrl, 200)
+        Dim objReceived As Threading.Tasks.Task(Of String()) = Listen(strUrl, 200, 3)
         Dim objJob As xJobJob = NewFullJob()
-        Assert.Equal("200", objJob.Send(strUrl))
+        objJob.eDictatorName.vString = "Dr. Zoë Ångström"
+        ' Each send releases its response; else the third waits for a connection the first two hold.
+        For iSend As Integer = 1 To 3
+            Dim objSend As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Run(Function() objJob.Send(strUrl))
+            Assert.True(objSend.Wait(10000))
+            Assert.Equal("200", objSend.Result)
+        Next
         Assert.True(objReceived.Wait(10000))
         Assert.Equal({"POST", "text/xml", objJob.GetXmlDOM.InnerXml}, objReceived.Result)
     End Sub
