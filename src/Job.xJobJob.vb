@@ -715,7 +715,7 @@ Public Class xJobJob
 
                 Case Else
                     If mvarSTValidations = True Then
-                        Err.Raise(-2147221500, ".xJobJob.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.localName)
+                        Err.Raise(vbObjectError + 4, ".xJobJob.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.localName)
                     End If
             End Select
 

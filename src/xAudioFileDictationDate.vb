@@ -236,7 +236,7 @@ Public Class xAudioFileDictationDate
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xAudioFileDictationDate.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xAudioFileDictationDate.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

@@ -232,7 +232,7 @@ Public Class xAudioFileDictationTime
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xAudioFileDictationTime.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xAudioFileDictationTime.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

@@ -207,7 +207,7 @@ Public Class xAudioFilePath
                 Case Else
                     If mvarSTValidations Then
                         ' Raising here leaves the attribute unchanged and adds no log entry.
-                        Err.Raise(-2147221500, ".xAudioFilePath.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xAudioFilePath.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             'Copy property into XML

@@ -250,7 +250,7 @@ Public Class xAudioFileSize
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xAudioFileSize.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xAudioFileSize.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

@@ -364,7 +364,7 @@ Public Class xAudioFilesAudioFile
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If modxJob002VBn40a.mvarSTValidations Then Err.Raise(-2147221500, ".xAudioFilesAudioFile.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If modxJob002VBn40a.mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xAudioFilesAudioFile.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.setAttribute("KeyCase", Value)
             mLstxAudioFilesAudioFile.Add(New KeyValuePair(Of String, Object)("@KeyCase", Value))

@@ -190,7 +190,7 @@ Public Class xJobAudioFiles
                 Case Else
                     'Invalid enumeration value
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xJobAudioFiles.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xJobAudioFiles.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)

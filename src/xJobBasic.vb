@@ -188,8 +188,8 @@ Public Sub New()
                 ' LocalName.
                 InitElement()
                 ' Only Title, Lower, Upper and Mixed pass. Any other value raises error
-                ' -2147221500 when modxJob002VBn40a.mvarSTValidations is true, before anything is
-                ' stored or logged. With it false the value is stored as given. For example,
+                ' vbObjectError + 4 when modxJob002VBn40a.mvarSTValidations is true, before
+                ' anything is stored or logged. With it false the value is stored as given. For example,
                 ' "Camel" on a new instance raises "Invalid enumeration value 'Camel' for element
                 ' DictatorName".
                 Select Case value
@@ -199,7 +199,7 @@ Public Sub New()
                     Case "Mixed"
                     Case Else
                     If (modxJob002VBn40a.mvarSTValidations) Then
-                        Err.Raise(-2147221500, ".xJobDictatorName.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xJobDictatorName.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
                     End If
                 End Select
                 mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -451,7 +451,7 @@ Public Sub New()
                     Case "Mixed"
                     Case Else
                     If (modxJob002VBn40a.mvarSTValidations) Then
-                        Err.Raise(-2147221500, ".xJobDictatorID.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xJobDictatorID.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
                     End If
                 End Select
                 mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -761,7 +761,7 @@ Public Sub New()
                     Case "Mixed"
                     Case Else
                     If (modxJob002VBn40a.mvarSTValidations) Then
-                        Err.Raise(-2147221500, ".xJobMedicalRecordNumber.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + 4, ".xJobMedicalRecordNumber.aKeyCase","Invalid enumeration value '"+value+"'"+" for element "+mvarXMLElement.LocalName)
                     End If
                 End Select
                 mvarXMLElement.SetAttribute("KeyCase", Value)

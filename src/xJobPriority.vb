@@ -187,7 +187,7 @@ Public Class xJobPriority
 				Case Else
 					' Only Title, Lower, Upper and Mixed pass. Other values raise only when
 					' mvarSTValidations is on and are otherwise written unchanged.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xJobPriority.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xJobPriority.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 			mLstxJobPriority.Add(New Generic.KeyValuePair(Of String, Object)("@KeyCase", Value))
@@ -259,7 +259,7 @@ Public Class xJobPriority
 		Select Case Value
 			Case "0", "1"
 			Case Else
-				If mvarSTValidations Then Err.Raise(-2147221500, ".xJobPriority.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
+				If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xJobPriority.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
 		End Select
 		If mvarIsEmpty Then
 			mvarXMLElement.InnerXml = Value

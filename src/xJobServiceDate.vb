@@ -189,7 +189,7 @@ Public Class xJobServiceDate
 				Case Else
 					' Only Title, Lower, Upper and Mixed are accepted. Any other value raises only
 					' when mvarSTValidations is on; otherwise it is stored like a valid one.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xJobServiceDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xJobServiceDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 			mLstxJobServiceDate.Add(New Generic.KeyValuePair(Of String, Object)("@KeyCase", Value))
