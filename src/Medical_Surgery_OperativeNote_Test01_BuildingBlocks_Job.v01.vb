@@ -64,9 +64,9 @@ Public Class xAudioFileDuration
             ' "AudioFile:Duration" in the AudioFile namespace; the constructor always sets a
             ' prefix, so this branch is the one normally taken.
             If mvarNamespacePrefix = "" Then
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
             Else
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace)
             End If
             mvarXMLDOM.AppendChild(mvarXMLElement)
         End If
@@ -194,7 +194,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Unit", CType(Value, String))
+            mvarXMLElement.SetAttribute("Unit", Value)
             ' Every assignment is appended, repeats included and in call order; attribute
             ' entries carry an "@" before the name, content entries use the property name.
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Unit", Value))
@@ -208,7 +208,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("ID", CType(Value, String))
+            mvarXMLElement.SetAttribute("ID", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@ID", Value))
         End Set
     End Property
@@ -220,7 +220,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Class", CType(Value, String))
+            mvarXMLElement.SetAttribute("Class", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Class", Value))
         End Set
     End Property
@@ -232,7 +232,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Alias", CType(Value, String))
+            mvarXMLElement.SetAttribute("Alias", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Alias", Value))
         End Set
     End Property
@@ -244,7 +244,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Key", CType(Value, String))
+            mvarXMLElement.SetAttribute("Key", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Key", Value))
         End Set
     End Property
@@ -265,7 +265,7 @@ Public Class xAudioFileDuration
                         Err.Raise(vbObjectError + 4, ".xAudioFileDuration.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))
+            mvarXMLElement.SetAttribute("KeyCase", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@KeyCase", Value))
         End Set
     End Property
@@ -277,7 +277,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Type", CType(Value, String))
+            mvarXMLElement.SetAttribute("Type", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Type", Value))
         End Set
     End Property
@@ -289,7 +289,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Subtype", CType(Value, String))
+            mvarXMLElement.SetAttribute("Subtype", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@Subtype", Value))
         End Set
     End Property
@@ -301,7 +301,7 @@ Public Class xAudioFileDuration
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("href", CType(Value, String))
+            mvarXMLElement.SetAttribute("href", Value)
             mLstxAudioFileDuration.Add(New KeyValuePair(Of String, Object)("@href", Value))
         End Set
     End Property
@@ -397,9 +397,9 @@ Public Class xAudioFileFile
             ' With a prefix the element is created as a qualified name, for example
             ' "AudioFile:File" in the AudioFile namespace.
             If mvarNamespacePrefix = "" Then
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
             Else
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace)
             End If
             mvarXMLDOM.AppendChild(mvarXMLElement)
         End If
@@ -510,7 +510,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("ID", CType(Value, String))
+            mvarXMLElement.SetAttribute("ID", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@ID", Value))
         End Set
     End Property
@@ -522,7 +522,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Class", CType(Value, String))
+            mvarXMLElement.SetAttribute("Class", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@Class", Value))
         End Set
     End Property
@@ -534,7 +534,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Alias", CType(Value, String))
+            mvarXMLElement.SetAttribute("Alias", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@Alias", Value))
         End Set
     End Property
@@ -546,7 +546,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Key", CType(Value, String))
+            mvarXMLElement.SetAttribute("Key", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@Key", Value))
         End Set
     End Property
@@ -567,7 +567,7 @@ Public Class xAudioFileFile
                         Err.Raise(vbObjectError + 4, ".xAudioFileFile.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))
+            mvarXMLElement.SetAttribute("KeyCase", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@KeyCase", Value))
         End Set
     End Property
@@ -579,7 +579,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Type", CType(Value, String))
+            mvarXMLElement.SetAttribute("Type", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@Type", Value))
         End Set
     End Property
@@ -591,7 +591,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Subtype", CType(Value, String))
+            mvarXMLElement.SetAttribute("Subtype", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@Subtype", Value))
         End Set
     End Property
@@ -603,7 +603,7 @@ Public Class xAudioFileFile
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("href", CType(Value, String))
+            mvarXMLElement.SetAttribute("href", Value)
             mLstxAudioFileFile.Add(New KeyValuePair(Of String, Object)("@href", Value))
         End Set
     End Property
@@ -702,9 +702,9 @@ Public Class xJobNumber
             ' With a prefix the element is created as a qualified name, for example
             ' "Job:Number" in the Job namespace.
             If mvarNamespacePrefix = "" Then
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
             Else
-                mvarXMLElement = CType(mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace), XmlElement)
+                mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace)
             End If
             mvarXMLDOM.AppendChild(mvarXMLElement)
         End If
@@ -815,7 +815,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("ID", CType(Value, String))
+            mvarXMLElement.SetAttribute("ID", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@ID", Value))
         End Set
     End Property
@@ -827,7 +827,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Class", CType(Value, String))
+            mvarXMLElement.SetAttribute("Class", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@Class", Value))
         End Set
     End Property
@@ -839,7 +839,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Alias", CType(Value, String))
+            mvarXMLElement.SetAttribute("Alias", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@Alias", Value))
         End Set
     End Property
@@ -851,7 +851,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Key", CType(Value, String))
+            mvarXMLElement.SetAttribute("Key", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@Key", Value))
         End Set
     End Property
@@ -872,7 +872,7 @@ Public Class xJobNumber
                         Err.Raise(vbObjectError + 4, ".xJobNumber.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))
+            mvarXMLElement.SetAttribute("KeyCase", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@KeyCase", Value))
         End Set
     End Property
@@ -884,7 +884,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Type", CType(Value, String))
+            mvarXMLElement.SetAttribute("Type", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@Type", Value))
         End Set
     End Property
@@ -896,7 +896,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("Subtype", CType(Value, String))
+            mvarXMLElement.SetAttribute("Subtype", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@Subtype", Value))
         End Set
     End Property
@@ -908,7 +908,7 @@ Public Class xJobNumber
         End Get
         Set(ByVal Value As Object)
             Call InitElement()
-            mvarXMLElement.SetAttribute("href", CType(Value, String))
+            mvarXMLElement.SetAttribute("href", Value)
             mLstxJobNumber.Add(New KeyValuePair(Of String, Object)("@href", Value))
         End Set
     End Property

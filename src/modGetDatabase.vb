@@ -44,7 +44,7 @@ Friend Class modGetDatabase
             Dim strOutput As String = ""
             Dim i As Integer = 1
             Do
-                Dim c As Char = CChar(Mid(str, i, 1))
+                Dim c As Char = Mid(str, i, 1)
                 i += 1
                 strOutput = strOutput & c
                 ' The condition is true on every pass, so every single quote is written twice. For

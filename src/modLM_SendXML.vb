@@ -60,7 +60,7 @@ Module modLM_SendXML
 
                         Select Case HttpWResp.StatusCode
                             Case System.Net.HttpStatusCode.OK
-                                SendXMLToURL = CStr(200)
+                                SendXMLToURL = "200"
                             Case System.Net.HttpStatusCode.NotFound
                                 Throw New Exception(HttpWResp.StatusDescription)
                             Case System.Net.HttpStatusCode.MethodNotAllowed

@@ -36,9 +36,9 @@ Public Class xJobPriority
 	Private Sub InitElement()
 		If (mvarXMLElement Is Nothing) Then
 			If mvarNamespacePrefix = "" Then
-				mvarXMLElement = DirectCast(mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace), System.Xml.XmlElement)
+				mvarXMLElement = mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
 			Else
-				mvarXMLElement = DirectCast(mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, (mvarNamespacePrefix + (":" + mvarClsSchemaName)), mvarClsNamespace), System.Xml.XmlElement)
+				mvarXMLElement = mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarNamespacePrefix + ":" + mvarClsSchemaName, mvarClsNamespace)
 			End If
 			mvarXMLDOM.AppendChild(mvarXMLElement)
 		End If

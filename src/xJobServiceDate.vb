@@ -37,9 +37,9 @@ Public Class xJobServiceDate
 	Private Sub InitElement()
 		If (mvarXMLElement Is Nothing) Then
 			If mvarNamespacePrefix = "" Then
-				mvarXMLElement = DirectCast(mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace), System.Xml.XmlElement)
+				mvarXMLElement = mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
 			Else
-				mvarXMLElement = DirectCast(mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, (mvarNamespacePrefix + (":" + mvarClsSchemaName)), mvarClsNamespace), System.Xml.XmlElement)
+				mvarXMLElement = mvarXMLDOM.CreateNode(System.Xml.XmlNodeType.Element, mvarNamespacePrefix + ":" + mvarClsSchemaName, mvarClsNamespace)
 			End If
 			mvarXMLDOM.AppendChild(mvarXMLElement)
 		End If
