@@ -1,4 +1,3 @@
-Imports solraTra.Medical_Surgery_OperativeNote_Test01_BuildingBlocks.v01
 ''' <summary>
 ''' Writes one parsed job, its AudioFiles block and each AudioFile, plus their shared attributes,
 ''' into Access tables keyed by the filing ID. It also deletes, replaces and stamps those rows.
