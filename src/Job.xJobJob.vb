@@ -113,17 +113,14 @@ Public Class xJobJob
     End Property
 
     Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
-        Dim uDOM As System.Xml.XmlDocument
         Call DistroyContainerObjects()
         Try
-            uDOM = mvarXMLDOM
             ' Replaces the whole document element. If objXMLNode is Nothing, the DOM is left
             ' without a root, LoadNodes then fails on the missing element, and the result is
             ' False.
-            If Not uDOM.DocumentElement Is Nothing Then uDOM.RemoveChild(uDOM.DocumentElement)
-            If Not objXMLNode Is Nothing Then uDOM.AppendChild(uDOM.ImportNode(objXMLNode, True))
+            If Not mvarXMLDOM.DocumentElement Is Nothing Then mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
+            If Not objXMLNode Is Nothing Then mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
             Me.LoadNodes()
-            uDOM = Nothing
             LoadXMLNode = True
         Catch ex As System.Exception
             LoadXMLNode = False
@@ -188,8 +185,6 @@ Public Class xJobJob
         mvarClsSchemaName = "Job"
 
         mLstxJobJob = New List(Of System.Collections.Generic.KeyValuePair(Of String, Object))
-        Dim NsMgr As Xml.XmlNamespaceManager
-        NsMgr = modxJob002VBn40a.GetNSM()
         mvarOutputXML = "Complex XML Global"
         ' Output format and declaration start as global complex XML with the declaration
         ' preserved. LoadXML and Load replace the format with the detected one.
@@ -413,13 +408,9 @@ Public Class xJobJob
 
     End Function
     Public Function TransForm(ByVal InputXSLDOM As XmlDocument) As String
-        Dim OutputXMLDOM As System.Xml.XmlDocument
-        OutputXMLDOM = New System.Xml.XmlDocument
         TransForm = TransformToString(GetXmlDOM(), InputXSLDOM)
     End Function
     Public Function TransForm(ByVal strXSLPath As String) As String
-        Dim OutputXMLDOM As System.Xml.XmlDocument
-        OutputXMLDOM = New System.Xml.XmlDocument
         Dim XSLDOM As XmlDocument
         XSLDOM = New XmlDocument
         ' Returns Nothing when the file is missing or loads as empty. Otherwise it returns the
@@ -550,18 +541,14 @@ Public Class xJobJob
 
     Private Sub LoadNodes()
         Dim ocXMLNode As Xml.XmlNode
-        Dim ocXMLNodes As Xml.XmlNodeList
-        Dim ocXMLElement As System.Xml.XmlElement
 
         ' The loaded document's root becomes the element that later generation and the attribute
         ' accessors work on.
         mvarXMLElement = mvarXMLDOM.documentElement
 
-        ocXMLElement = mvarXMLElement
-
         ' Only direct children are searched, with the "Job" prefix resolved through NSManager.
         ' When an element is duplicated, only the first match is loaded.
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:Number", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:Number", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -572,7 +559,7 @@ Public Class xJobJob
             mvareNumber.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:DictatorName", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:DictatorName", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -580,7 +567,7 @@ Public Class xJobJob
             mvareDictatorName.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:DictatorID", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:DictatorID", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -588,7 +575,7 @@ Public Class xJobJob
             mvareDictatorID.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:MedicalRecordNumber", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:MedicalRecordNumber", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -596,7 +583,7 @@ Public Class xJobJob
             mvareMedicalRecordNumber.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:ServiceDate", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:ServiceDate", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -604,7 +591,7 @@ Public Class xJobJob
             mvareServiceDate.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:Priority", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:Priority", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -612,7 +599,7 @@ Public Class xJobJob
             mvarePriority.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLNode = ocXMLElement.SelectSingleNode("Job:AudioFiles", NSManager)
+        ocXMLNode = mvarXMLElement.SelectSingleNode("Job:AudioFiles", NSManager)
         If ocXMLNode Is Nothing Then
             'do nothing
         Else
@@ -620,8 +607,6 @@ Public Class xJobJob
             mvareAudioFiles.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
         End If
-        ocXMLElement = Nothing
-        ocXMLNodes = Nothing
         ocXMLNode = Nothing
     End Sub
 

@@ -90,31 +90,24 @@ Public Class xAudioFileDuration
     Public Function LoadXMLNode(ByRef objXMLNode As XmlNode) As Boolean
         'Loads this element with data from
         ' the passed XML Element
-        Dim xmlDOM As XmlDocument
-
         Try
-            xmlDOM = mvarXMLDOM
-
             'Check existing top level node
-            If Not (xmlDOM.DocumentElement Is Nothing) Then
+            If Not (mvarXMLDOM.DocumentElement Is Nothing) Then
                 'Remove it and append the new one
-                xmlDOM.RemoveChild(xmlDOM.DocumentElement)
+                mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
             End If
 
             'Import node into DOM
             If Not (objXMLNode Is Nothing) Then
                 ' ImportNode makes a deep copy owned by the private document, so later
                 ' property changes edit the copy and never the caller's node.
-                xmlDOM.AppendChild(xmlDOM.ImportNode(objXMLNode, True))
+                mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
             End If
 
             ' This rebinds the properties to the imported root; without it they would keep
             ' editing the element that was just removed. When objXMLNode is Nothing the
             ' document is left empty, so the next property access builds a fresh element.
             LoadNodes()
-
-            'Clear up
-            xmlDOM = Nothing
 
             Return True
 
@@ -160,7 +153,6 @@ Public Class xAudioFileDuration
 
         Dim oNodeList As XmlNodeList
         Dim oNode As XmlNode
-        Dim oAttribNode As XmlAttribute
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
@@ -171,7 +163,6 @@ Public Class xAudioFileDuration
         'Clear up
         oNodeList = Nothing
         oNode = Nothing
-        oAttribNode = Nothing
     End Sub
 
 #End Region
@@ -416,28 +407,21 @@ Public Class xAudioFileFile
     Public Function LoadXMLNode(ByRef objXMLNode As XmlNode) As Boolean
         'Loads this element with data from
         ' the passed XML Element
-        Dim xmlDOM As XmlDocument
-
         Try
-            xmlDOM = mvarXMLDOM
-
             'Check existing top level node
-            If Not (xmlDOM.DocumentElement Is Nothing) Then
+            If Not (mvarXMLDOM.DocumentElement Is Nothing) Then
                 'Remove it and append the new one
-                xmlDOM.RemoveChild(xmlDOM.DocumentElement)
+                mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
             End If
 
             'Import node into DOM
             If Not (objXMLNode Is Nothing) Then
-                xmlDOM.AppendChild(xmlDOM.ImportNode(objXMLNode, True))
+                mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
             End If
 
             ' Rebinds the properties to the imported root. When objXMLNode is Nothing the
             ' document stays empty and the next property access builds a fresh element.
             LoadNodes()
-
-            'Clear up
-            xmlDOM = Nothing
 
             Return True
 
@@ -479,7 +463,6 @@ Public Class xAudioFileFile
 
         Dim oNodeList As XmlNodeList
         Dim oNode As XmlNode
-        Dim oAttribNode As XmlAttribute
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
@@ -490,7 +473,6 @@ Public Class xAudioFileFile
         'Clear up
         oNodeList = Nothing
         oNode = Nothing
-        oAttribNode = Nothing
     End Sub
 
 #End Region
@@ -721,28 +703,21 @@ Public Class xJobNumber
     Public Function LoadXMLNode(ByRef objXMLNode As XmlNode) As Boolean
         'Loads this element with data from
         ' the passed XML Element
-        Dim xmlDOM As XmlDocument
-
         Try
-            xmlDOM = mvarXMLDOM
-
             'Check existing top level node
-            If Not (xmlDOM.DocumentElement Is Nothing) Then
+            If Not (mvarXMLDOM.DocumentElement Is Nothing) Then
                 'Remove it and append the new one
-                xmlDOM.RemoveChild(xmlDOM.DocumentElement)
+                mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
             End If
 
             'Import node into DOM
             If Not (objXMLNode Is Nothing) Then
-                xmlDOM.AppendChild(xmlDOM.ImportNode(objXMLNode, True))
+                mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
             End If
 
             ' Rebinds the properties to the imported root. When objXMLNode is Nothing the
             ' document stays empty and the next property access builds a fresh element.
             LoadNodes()
-
-            'Clear up
-            xmlDOM = Nothing
 
             Return True
 
@@ -784,7 +759,6 @@ Public Class xJobNumber
 
         Dim oNodeList As XmlNodeList
         Dim oNode As XmlNode
-        Dim oAttribNode As XmlAttribute
 
         'Remove dependent child nodes
         oNodeList = mvarXMLElement.SelectNodes("./*")
@@ -795,7 +769,6 @@ Public Class xJobNumber
         'Clear up
         oNodeList = Nothing
         oNode = Nothing
-        oAttribNode = Nothing
     End Sub
 
 #End Region

@@ -126,8 +126,6 @@ Public Class xAudioFileDictationDate
         Call InitElement()
 
         Dim iPropertyNode As System.Xml.XmlNode
-        Dim oElement As System.Xml.XmlNode
-        Dim iAttribute As System.Xml.XmlAttribute
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
@@ -136,8 +134,6 @@ Public Class xAudioFileDictationDate
         Next
 
         vAll = Nothing
-        oElement = Nothing
-        iAttribute = Nothing
 
     End Sub
     Private Sub LoadNodes()

@@ -122,8 +122,6 @@ Public Class xAudioFileDictationTime
         Call InitElement()
 
         Dim iPropertyNode As System.Xml.XmlNode
-        Dim oElement As System.Xml.XmlNode
-        Dim iAttribute As System.Xml.XmlAttribute
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
@@ -132,8 +130,6 @@ Public Class xAudioFileDictationTime
         Next
 
         vAll = Nothing
-        oElement = Nothing
-        iAttribute = Nothing
 
     End Sub
     Private Sub LoadNodes()

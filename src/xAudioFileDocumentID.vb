@@ -105,8 +105,6 @@ Public Class xAudioFileDocumentID
     Private Sub GenerateXML()
         Dim objNodeList As XmlNodeList
         Dim objNode As System.Xml.XmlNode
-        Dim objSubNode As System.Xml.XmlNode
-        Dim objAttribute As System.Xml.XmlAttribute
 
         InitElement()
 
@@ -119,8 +117,6 @@ Public Class xAudioFileDocumentID
 
 
         objNodeList = Nothing
-        objSubNode = Nothing
-        objAttribute = Nothing
 
     End Sub
 

@@ -104,8 +104,6 @@ Public Class xAudioFileID
     Private Sub GenerateXML()
         Dim objNodeList As XmlNodeList
         Dim objNode As System.Xml.XmlNode
-        Dim objSubNode As System.Xml.XmlNode
-        Dim objAttribute As System.Xml.XmlAttribute
 
         InitElement()
 
@@ -118,8 +116,6 @@ Public Class xAudioFileID
 
 
         objNodeList = Nothing
-        objSubNode = Nothing
-        objAttribute = Nothing
 
     End Sub
 

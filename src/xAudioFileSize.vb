@@ -121,8 +121,6 @@ Public Class xAudioFileSize
         Call InitElement()
 
         Dim iPropertyNode As System.Xml.XmlNode
-        Dim oElement As System.Xml.XmlNode
-        Dim iAttribute As System.Xml.XmlAttribute
 
         Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
@@ -131,8 +129,6 @@ Public Class xAudioFileSize
         Next
 
         vAll = Nothing
-        oElement = Nothing
-        iAttribute = Nothing
 
     End Sub
     Private Sub LoadNodes()

@@ -211,7 +211,6 @@ Public Class xAudioFilesAudioFile
     Private Sub LoadNodes()
         mvarXMLElement = mvarXMLDOM.DocumentElement
         Dim objXMLNode As System.Xml.XmlNode
-        Dim objXMLNodeList As System.Xml.XmlNodeList
         With mvarXMLElement
             objXMLNode = .SelectSingleNode("AudioFile:DocumentID", modxJob002VBn40a.NSManager)
             If objXMLNode IsNot Nothing Then
@@ -296,7 +295,6 @@ Public Class xAudioFilesAudioFile
                 mvareFile = Nothing
             End If
         End With
-        objXMLNodeList = Nothing
         objXMLNode = Nothing
     End Sub
     ''' <summary>

@@ -88,8 +88,6 @@ Public Class xJobAudioFiles
     End Sub
     Private Sub GenerateXML()
         Dim oNode As System.Xml.XmlNode
-        Dim oChild As System.Xml.XmlNode
-        Dim oAttAttribute As System.Xml.XmlAttribute
         InitElement()
         Dim oList As xmlNodeList = mvarXMLElement.SelectNodes("./*")
         For Each oNode In oList.Cast(Of System.Xml.XmlNode).ToList
@@ -106,9 +104,6 @@ Public Class xJobAudioFiles
                 End If
             Next
         End If
-        'set node objects to Nothing - they don't need to be cleaned up because they've already been added to the tree (if necessary)
-        oChild = Nothing
-        oAttAttribute = Nothing
     End Sub
     Private Sub LoadNodes()
         ' After a load the imported root becomes the working element, so the attribute properties

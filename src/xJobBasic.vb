@@ -65,23 +65,20 @@ Public Class xJobDictatorName
         ''' wrapped one. Returns False instead of raising when any step throws.
         ''' </summary>
         Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
-            Dim objDOM As System.Xml.XmlDocument
             Try
-                objDOM = mvarXMLDOM
                 ' A document holds only one root element, so the current one must go before the
                 ' copy is appended.
-                If Not objDOM.DocumentElement Is Nothing Then
-                    objDOM.RemoveChild(objDOM.DocumentElement)
+                If Not mvarXMLDOM.DocumentElement Is Nothing Then
+                    mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
                 End If
                 ' With Nothing the document is left empty and LoadNodes sets the element to
                 ' Nothing. The next property access then creates a new empty element.
                 If Not objXMLNode Is Nothing Then
                     ' ImportNode is needed because a node from another document cannot be appended
                     ' here directly. True copies its attributes and children as well.
-                    objDOM.AppendChild(objDOM.ImportNode(objXMLNode, True))
+                    mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
                 End If
                 LoadNodes()
-                objDOM = Nothing
                 LoadXMLNode = True
             Catch e As Exception
                 LoadXMLNode = False
@@ -110,14 +107,12 @@ Public Sub New()
             InitElement()
             Dim objChildren As System.Xml.XmlNodeList
             Dim objChild As System.Xml.XmlNode
-            Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
                 For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing
                 objChild = Nothing
-                objAttr = Nothing
         End Sub
         ''' <summary>
         ''' Picks up whatever root the document now holds, or Nothing when it is empty.
@@ -325,20 +320,17 @@ Public Class xJobDictatorID
         ''' Returns False instead of raising on any failure.
         ''' </summary>
         Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
-            Dim objDOM As System.Xml.XmlDocument
             Try
-                objDOM = mvarXMLDOM
                 ' Only one root is allowed, so the old one is removed before the copy goes in.
-                If Not objDOM.DocumentElement Is Nothing Then
-                    objDOM.RemoveChild(objDOM.DocumentElement)
+                If Not mvarXMLDOM.DocumentElement Is Nothing Then
+                    mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
                 End If
                 ' Nothing leaves the document empty, and the next property access builds a fresh
                 ' element.
                 If Not objXMLNode Is Nothing Then
-                    objDOM.AppendChild(objDOM.ImportNode(objXMLNode, True))
+                    mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
                 End If
                 LoadNodes()
-                objDOM = Nothing
                 LoadXMLNode = True
             Catch e As Exception
                 LoadXMLNode = False
@@ -369,14 +361,12 @@ Public Sub New()
             InitElement()
             Dim objChildren As System.Xml.XmlNodeList
             Dim objChild As System.Xml.XmlNode
-            Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
                 For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing
                 objChild = Nothing
-                objAttr = Nothing
         End Sub
         Private Sub LoadNodes()
             mvarXMLElement = mvarXMLDOM.DocumentElement
@@ -575,20 +565,17 @@ End Class
         ''' Returns False instead of raising on any failure.
         ''' </summary>
         Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
-            Dim objDOM As System.Xml.XmlDocument
             Try
-                objDOM = mvarXMLDOM
                 ' Only one root is allowed, so the old one is removed before the copy goes in.
-                If Not objDOM.DocumentElement Is Nothing Then
-                    objDOM.RemoveChild(objDOM.DocumentElement)
+                If Not mvarXMLDOM.DocumentElement Is Nothing Then
+                    mvarXMLDOM.RemoveChild(mvarXMLDOM.DocumentElement)
                 End If
                 ' Nothing leaves the document empty, and the next property access builds a fresh
                 ' element.
                 If Not objXMLNode Is Nothing Then
-                    objDOM.AppendChild(objDOM.ImportNode(objXMLNode, True))
+                    mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(objXMLNode, True))
                 End If
                 LoadNodes()
-                objDOM = Nothing
                 LoadXMLNode = True
             Catch e As Exception
                 LoadXMLNode = False
@@ -619,14 +606,12 @@ Public Sub New()
             InitElement()
             Dim objChildren As System.Xml.XmlNodeList
             Dim objChild As System.Xml.XmlNode
-            Dim objAttr As System.Xml.XmlAttribute
             objChildren = mvarXMLElement.SelectNodes("./*")
                 For Each objChild In objChildren.Cast(Of System.Xml.XmlNode).ToList
                     mvarXMLElement.RemoveChild(objChild)
                 Next
                 objChildren = Nothing
                 objChild = Nothing
-                objAttr = Nothing
         End Sub
         Private Sub LoadNodes()
             mvarXMLElement = mvarXMLDOM.DocumentElement

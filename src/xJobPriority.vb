@@ -95,7 +95,6 @@ Public Class xJobPriority
 	Private Sub GenerateXML()
 		Dim CurChildNodes As System.Xml.XmlNodeList
 		Dim curChildNode As System.Xml.XmlNode
-		Dim tAttribute As System.Xml.XmlAttribute
 
 		InitElement()
 		CurChildNodes = mvarXMLElement.SelectNodes("./*")
@@ -105,7 +104,6 @@ Public Class xJobPriority
 
 		CurChildNodes = Nothing
 		curChildNode = Nothing
-		tAttribute = Nothing
 	End Sub
 #End Region
 #Region "LoadNodes()"

@@ -97,7 +97,6 @@ Public Class xJobServiceDate
 	Private Sub GenerateXML()
 		Dim CurChildNodes As System.Xml.XmlNodeList
 		Dim curChildNode As System.Xml.XmlNode
-		Dim tAttribute As System.Xml.XmlAttribute
 
 		InitElement()
 		CurChildNodes = mvarXMLElement.SelectNodes("./*")
@@ -107,7 +106,6 @@ Public Class xJobServiceDate
 
 		CurChildNodes = Nothing
 		curChildNode = Nothing
-		tAttribute = Nothing
 	End Sub
 #End Region
 #Region "LoadNodes()"
