@@ -18,7 +18,7 @@ Friend Class modAddDatabase
     ''' </summary>
     Private strTableNames As String = "Job,AudioFiles,AudioFile,AudioFiles_AudioFile,Job_AudioFiles,Attribute_Global,Job,AudioFiles,AudioFile,AudioFiles_AudioFile,Job_AudioFiles,Attribute_Global,"
     Private iJobCounter As Integer = 0
-    Private objJb_AdFls As xJobAudioFiles   ''           AudioFiles
+    Private objJob_AudioFiles As xJobAudioFiles   ''           AudioFiles
     Private strGAttAudioFilesID As String = ""
     Private iAudioFilesCounter As Integer = 0
     Private strGAttAudioFileID As String = ""
@@ -34,9 +34,9 @@ Friend Class modAddDatabase
     ''' of returning False, so callers only ever see True.
     ''' </summary>
     Private Function CheckIDValue(ByVal mvarFilingID As String) As Boolean
-        Dim rOne As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("^[a-zA-Z0-9_ .]+$")
-        Dim rMatched As System.Text.RegularExpressions.Match = rOne.Match(mvarFilingID)
-        If Not rMatched.Success Then
+        Dim objRegExp As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("^[a-zA-Z0-9_ .]+$")
+        Dim objMatch As System.Text.RegularExpressions.Match = objRegExp.Match(mvarFilingID)
+        If Not objMatch.Success Then
             Throw New Exception(strWrongFilingIDErrorMessage)
         End If
         Return True
@@ -45,30 +45,30 @@ Friend Class modAddDatabase
     ''' Wraps a value as an SQL string literal, doubling each single quote: it's becomes 'it''s'.
     ''' Nothing gives the unquoted word NULL, and any failure gives "".
     ''' </summary>
-    Private Function GetDatabaseString(ByVal str1 As Object) As String
+    Private Function GetDatabaseString(ByVal objValue As Object) As String
         Try
-            If Not str1 Is Nothing Then
-                Dim mvar As String = str1.ToString
-                mvar = Trim(mvar)
-                If InStr(1, mvar, "'") = 0 Then
-                    GetDatabaseString = "'" & mvar & "'"
+            If Not objValue Is Nothing Then
+                Dim strValue As String = objValue.ToString
+                strValue = Trim(strValue)
+                If InStr(1, strValue, "'") = 0 Then
+                    GetDatabaseString = "'" & strValue & "'"
                     Exit Function
                 End If
                 Dim iStrLen As Integer
                 Dim iCounter As Integer
                 Dim strBuild As String = ""
                 Dim c As Char
-                iStrLen = Len(mvar)
+                iStrLen = Len(strValue)
                 iCounter = 1
                 Do While (iCounter <= iStrLen)
-                    c = Mid(mvar, iCounter, 1)
+                    c = Mid(strValue, iCounter, 1)
                     iCounter = iCounter + 1
                     strBuild = strBuild & c
                     If (iCounter <= (iStrLen + 1) And c = "'") Then
                         strBuild = strBuild & c
                     End If
                 Loop
-                mvar = strBuild
+                strValue = strBuild
                 GetDatabaseString = "'" & strBuild & "'"
             Else
                 GetDatabaseString = "NULL"
@@ -81,11 +81,11 @@ Friend Class modAddDatabase
     ''' Nothing becomes DBNull, so the parameter writes NULL. Anything else is written as its
     ''' trimmed string, and an empty string stays empty rather than NULL.
     ''' </summary>
-    Private Function GetDatabaseValue(ByVal str1 As Object) As Object
-        If str1 Is Nothing Then
+    Private Function GetDatabaseValue(ByVal objValue As Object) As Object
+        If objValue Is Nothing Then
             Return System.DBNull.Value
         End If
-        Return Trim(str1.ToString)
+        Return Trim(objValue.ToString)
     End Function
     ''' <summary>
     ''' Obj is late bound and must expose xmlNode and the a* members used below; otherwise the
@@ -102,7 +102,7 @@ Friend Class modAddDatabase
             ' OLE DB binds ? placeholders by position, not by name, so every AddWithValue below
             ' must run in the same order as its column is appended. The first ? is GlobalAttId.
             Dim strValueList As String = " ) values(?,"
-            Dim iValueCount As Boolean = False
+            Dim blnValueFound As Boolean = False
             Dim myCmd As New System.Data.OleDb.OleDbCommand
             myCmd.Parameters.AddWithValue("@GlobalAttId", mvarID)
             ''For c_ID
@@ -111,7 +111,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_ID", GetDatabaseValue(Obj.aID.ToString))
                     strColumnsList = strColumnsList & "c_ID,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_Class
@@ -120,7 +120,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Class", GetDatabaseValue(Obj.aClass.ToString))
                     strColumnsList = strColumnsList & "c_Class,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_Alias
@@ -129,7 +129,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Alias", GetDatabaseValue(Obj.aAlias.ToString))
                     strColumnsList = strColumnsList & "c_Alias,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_Key
@@ -138,7 +138,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Key", GetDatabaseValue(Obj.aKey.ToString))
                     strColumnsList = strColumnsList & "c_Key,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_KeyCase
@@ -147,7 +147,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_KeyCase", GetDatabaseValue(Obj.aKeyCase.ToString))
                     strColumnsList = strColumnsList & "c_KeyCase,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_Type
@@ -156,7 +156,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Type", GetDatabaseValue(Obj.aType.ToString))
                     strColumnsList = strColumnsList & "c_Type,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_Subtype
@@ -165,7 +165,7 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_Subtype", GetDatabaseValue(Obj.aSubtype.ToString))
                     strColumnsList = strColumnsList & "c_Subtype,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
             ''For c_href
@@ -174,10 +174,10 @@ Friend Class modAddDatabase
                     strValueList = strValueList & "?,"
                     myCmd.Parameters.AddWithValue("@c_href", GetDatabaseValue(Obj.ahref.ToString))
                     strColumnsList = strColumnsList & "c_href,"
-                    iValueCount = True
+                    blnValueFound = True
                 End If
             End If
-            If iValueCount Then
+            If blnValueFound Then
                 ' Drops the trailing comma from both lists. For example, "c_ID,c_Class," becomes
                 ' "c_ID,c_Class", and " ) values(?,?,?," becomes " ) values(?,?,?" before ")" is
                 ' added.
@@ -196,7 +196,7 @@ Friend Class modAddDatabase
             AddGlogalAttributes = ""
         End Try
     End Function
-    Private Sub fJb_AdFls(ByVal mvarFilingID As String, _
+    Private Sub fJob_AudioFiles(ByVal mvarFilingID As String, _
                           ByVal JobID As String, _
                           ByVal varxJobJob As xJobJob, _
                           ByRef ObjConn As System.Data.OleDb.OleDbConnection)
@@ -204,14 +204,12 @@ Friend Class modAddDatabase
             Dim AudioFilesID As String
             Dim strSQLInsert As String = ""
             Dim myCmd As New System.Data.OleDb.OleDbCommand
-            Dim xJb As xJobJob = varxJobJob
-            objJb_AdFls = xJb.eAudioFiles
-            Dim xJb_AdFls As xJobAudioFiles = objJb_AdFls
-            strGAttAudioFilesID = AddGlogalAttributes(objJb_AdFls, ObjConn, mvarFilingID)
+            objJob_AudioFiles = varxJobJob.eAudioFiles
+            strGAttAudioFilesID = AddGlogalAttributes(objJob_AudioFiles, ObjConn, mvarFilingID)
             ' Rows are written only for an element with content or attributes. An empty one is
             ' skipped and does not use up a counter value, but its attribute insert above has
             ' already been attempted.
-            If xJb_AdFls.xmlNode.InnerXml.Length > 0 Or xJb_AdFls.xmlNode.HasAttributes Then
+            If objJob_AudioFiles.xmlNode.InnerXml.Length > 0 Or objJob_AudioFiles.xmlNode.HasAttributes Then
                 AudioFilesID = ""
                 iAudioFilesCounter = iAudioFilesCounter + 1
                 ' Example: the first AudioFiles on this instance gets "AudioFiles001".
@@ -232,12 +230,11 @@ Friend Class modAddDatabase
                 myCmd.Parameters.AddWithValue("@Job", JobID)
                 myCmd.Parameters.AddWithValue("@AudioFiles", AudioFilesID)
                 myCmd.ExecuteNonQuery()
-                For Each eAudioFilesAudioFile As xAudioFilesAudioFile In xJb_AdFls.eAudioFileCol
+                For Each eAudioFilesAudioFile As xAudioFilesAudioFile In objJob_AudioFiles.eAudioFileCol
                     ' This is written before the content check below, so an empty AudioFile can
                     ' still leave an Attribute_Global row.
                     strGAttAudioFileID = AddGlogalAttributes(eAudioFilesAudioFile, ObjConn, mvarFilingID)
-                    Dim xJb_Adfl_AdFl As xAudioFilesAudioFile = eAudioFilesAudioFile
-                    If xJb_Adfl_AdFl.xmlNode.InnerXml.Length > 0 Or xJb_Adfl_AdFl.xmlNode.HasAttributes Then
+                    If eAudioFilesAudioFile.xmlNode.InnerXml.Length > 0 Or eAudioFilesAudioFile.xmlNode.HasAttributes Then
                         Dim AudioFileID As String = ""
                         iAudioFileCounter = iAudioFileCounter + 1
                         AudioFileID = CreateID("AudioFile", iAudioFileCounter)
@@ -252,24 +249,24 @@ Friend Class modAddDatabase
                         ' Attribute_Global row while the command is being built.
                         myCmd.Parameters.AddWithValue("@Job", JobID)
                         myCmd.Parameters.AddWithValue("@AudioFile", AudioFileID)
-                        myCmd.Parameters.AddWithValue("@c_DocumentID", GetDatabaseValue(xJb_Adfl_AdFl.eDocumentID.vString))
-                        myCmd.Parameters.AddWithValue("@g_DocumentID_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eDocumentID, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_ID", GetDatabaseValue(xJb_Adfl_AdFl.eID.vString))
-                        myCmd.Parameters.AddWithValue("@g_ID_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eID, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_Path", GetDatabaseValue(xJb_Adfl_AdFl.ePath.vString))
-                        myCmd.Parameters.AddWithValue("@g_Path_ID", AddGlogalAttributes(xJb_Adfl_AdFl.ePath, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_DictationDate", GetDatabaseValue(xJb_Adfl_AdFl.eDictationDate.vDate))
-                        myCmd.Parameters.AddWithValue("@g_DictationDate_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eDictationDate, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_DictationTime", GetDatabaseValue(xJb_Adfl_AdFl.eDictationTime.vTime))
-                        myCmd.Parameters.AddWithValue("@g_DictationTime_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eDictationTime, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_Size", GetDatabaseValue(xJb_Adfl_AdFl.eSize.vPositiveInteger))
-                        myCmd.Parameters.AddWithValue("@a_SizeUnit", GetDatabaseValue(xJb_Adfl_AdFl.eSize.aUnit))
-                        myCmd.Parameters.AddWithValue("@g_Size_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eSize, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_Duration", GetDatabaseValue(xJb_Adfl_AdFl.eDuration.vPositiveInteger))
-                        myCmd.Parameters.AddWithValue("@a_DurationUnit", GetDatabaseValue(xJb_Adfl_AdFl.eDuration.aUnit))
-                        myCmd.Parameters.AddWithValue("@g_Duration_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eDuration, ObjConn, mvarFilingID))
-                        myCmd.Parameters.AddWithValue("@c_File", GetDatabaseValue(xJb_Adfl_AdFl.eFile.vString))
-                        myCmd.Parameters.AddWithValue("@g_File_ID", AddGlogalAttributes(xJb_Adfl_AdFl.eFile, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_DocumentID", GetDatabaseValue(eAudioFilesAudioFile.eDocumentID.vString))
+                        myCmd.Parameters.AddWithValue("@g_DocumentID_ID", AddGlogalAttributes(eAudioFilesAudioFile.eDocumentID, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_ID", GetDatabaseValue(eAudioFilesAudioFile.eID.vString))
+                        myCmd.Parameters.AddWithValue("@g_ID_ID", AddGlogalAttributes(eAudioFilesAudioFile.eID, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_Path", GetDatabaseValue(eAudioFilesAudioFile.ePath.vString))
+                        myCmd.Parameters.AddWithValue("@g_Path_ID", AddGlogalAttributes(eAudioFilesAudioFile.ePath, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_DictationDate", GetDatabaseValue(eAudioFilesAudioFile.eDictationDate.vDate))
+                        myCmd.Parameters.AddWithValue("@g_DictationDate_ID", AddGlogalAttributes(eAudioFilesAudioFile.eDictationDate, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_DictationTime", GetDatabaseValue(eAudioFilesAudioFile.eDictationTime.vTime))
+                        myCmd.Parameters.AddWithValue("@g_DictationTime_ID", AddGlogalAttributes(eAudioFilesAudioFile.eDictationTime, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_Size", GetDatabaseValue(eAudioFilesAudioFile.eSize.vPositiveInteger))
+                        myCmd.Parameters.AddWithValue("@a_SizeUnit", GetDatabaseValue(eAudioFilesAudioFile.eSize.aUnit))
+                        myCmd.Parameters.AddWithValue("@g_Size_ID", AddGlogalAttributes(eAudioFilesAudioFile.eSize, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_Duration", GetDatabaseValue(eAudioFilesAudioFile.eDuration.vPositiveInteger))
+                        myCmd.Parameters.AddWithValue("@a_DurationUnit", GetDatabaseValue(eAudioFilesAudioFile.eDuration.aUnit))
+                        myCmd.Parameters.AddWithValue("@g_Duration_ID", AddGlogalAttributes(eAudioFilesAudioFile.eDuration, ObjConn, mvarFilingID))
+                        myCmd.Parameters.AddWithValue("@c_File", GetDatabaseValue(eAudioFilesAudioFile.eFile.vString))
+                        myCmd.Parameters.AddWithValue("@g_File_ID", AddGlogalAttributes(eAudioFilesAudioFile.eFile, ObjConn, mvarFilingID))
                         myCmd.Parameters.AddWithValue("@g_AudioFile_ID", strGAttAudioFileID)
                         myCmd.ExecuteNonQuery()
                         ''4) Create record in Table Name as AudioFiles_AudioFile
@@ -281,11 +278,8 @@ Friend Class modAddDatabase
                         myCmd.Parameters.AddWithValue("@AudioFile", AudioFileID)
                         myCmd.ExecuteNonQuery()
                     End If
-                    xJb_Adfl_AdFl = Nothing
                 Next
             End If
-            xJb_AdFls = Nothing
-            xJb = Nothing
         Catch ex As Exception
             ' The exception is not rethrown; its message and stack trace are appended. Callers
             ' must inspect strErrorMessage to notice a partial AudioFiles insert, and rows
@@ -338,7 +332,6 @@ Friend Class modAddDatabase
         If mvarDs.Tables(0).Rows.Count > 0 Then
             Throw New Exception("Instance '" & mvarFilingID & "' already exists. Please provide another Instance")
         End If
-        Dim xJobJob As xJobJob = varxJobJob
         strJobID = ""
         iJobCounter = iJobCounter + 1
         strJobID = mvarFilingID
@@ -352,31 +345,29 @@ Friend Class modAddDatabase
         myCmd.Parameters.AddWithValue("@Job", strJobID)
         ' Concatenating with "" turns Nothing into an empty string, so p_SchemaLocation is never
         ' NULL, unlike the columns passed through GetDatabaseValue.
-        myCmd.Parameters.AddWithValue("@p_SchemaLocation", "" & xJobJob.aSchemaLocation)
-        myCmd.Parameters.AddWithValue("@c_Number", GetDatabaseValue(xJobJob.eNumber.vPositiveInteger))
-        myCmd.Parameters.AddWithValue("@g_Number_ID", AddGlogalAttributes(xJobJob.eNumber, ObjConn, mvarFilingID))
-        myCmd.Parameters.AddWithValue("@c_DictatorName", GetDatabaseValue(xJobJob.eDictatorName.vString))
-        myCmd.Parameters.AddWithValue("@g_DictatorName_ID", AddGlogalAttributes(xJobJob.eDictatorName, ObjConn, mvarFilingID))
-        myCmd.Parameters.AddWithValue("@c_DictatorID", GetDatabaseValue(xJobJob.eDictatorID.vString))
-        myCmd.Parameters.AddWithValue("@g_DictatorID_ID", AddGlogalAttributes(xJobJob.eDictatorID, ObjConn, mvarFilingID))
-        myCmd.Parameters.AddWithValue("@c_MedicalRecordNumber", GetDatabaseValue(xJobJob.eMedicalRecordNumber.vString))
-        myCmd.Parameters.AddWithValue("@a_PatientID", GetDatabaseValue(xJobJob.eMedicalRecordNumber.aPatientID))
-        myCmd.Parameters.AddWithValue("@a_First", GetDatabaseValue(xJobJob.eMedicalRecordNumber.aFirst))
-        myCmd.Parameters.AddWithValue("@a_Middle", GetDatabaseValue(xJobJob.eMedicalRecordNumber.aMiddle))
-        myCmd.Parameters.AddWithValue("@a_Last", GetDatabaseValue(xJobJob.eMedicalRecordNumber.aLast))
-        myCmd.Parameters.AddWithValue("@a_Suffix", GetDatabaseValue(xJobJob.eMedicalRecordNumber.aSuffix))
-        myCmd.Parameters.AddWithValue("@g_MedicalRecordNumber_ID", AddGlogalAttributes(xJobJob.eMedicalRecordNumber, ObjConn, mvarFilingID))
-        myCmd.Parameters.AddWithValue("@c_ServiceDate", GetDatabaseValue(xJobJob.eServiceDate.vDateTime))
-        myCmd.Parameters.AddWithValue("@g_ServiceDate_ID", AddGlogalAttributes(xJobJob.eServiceDate, ObjConn, mvarFilingID))
-        myCmd.Parameters.AddWithValue("@c_Priority", GetDatabaseValue(xJobJob.ePriority.vEnumeration))
-        myCmd.Parameters.AddWithValue("@g_Priority_ID", AddGlogalAttributes(xJobJob.ePriority, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@p_SchemaLocation", "" & varxJobJob.aSchemaLocation)
+        myCmd.Parameters.AddWithValue("@c_Number", GetDatabaseValue(varxJobJob.eNumber.vPositiveInteger))
+        myCmd.Parameters.AddWithValue("@g_Number_ID", AddGlogalAttributes(varxJobJob.eNumber, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@c_DictatorName", GetDatabaseValue(varxJobJob.eDictatorName.vString))
+        myCmd.Parameters.AddWithValue("@g_DictatorName_ID", AddGlogalAttributes(varxJobJob.eDictatorName, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@c_DictatorID", GetDatabaseValue(varxJobJob.eDictatorID.vString))
+        myCmd.Parameters.AddWithValue("@g_DictatorID_ID", AddGlogalAttributes(varxJobJob.eDictatorID, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@c_MedicalRecordNumber", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.vString))
+        myCmd.Parameters.AddWithValue("@a_PatientID", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.aPatientID))
+        myCmd.Parameters.AddWithValue("@a_First", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.aFirst))
+        myCmd.Parameters.AddWithValue("@a_Middle", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.aMiddle))
+        myCmd.Parameters.AddWithValue("@a_Last", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.aLast))
+        myCmd.Parameters.AddWithValue("@a_Suffix", GetDatabaseValue(varxJobJob.eMedicalRecordNumber.aSuffix))
+        myCmd.Parameters.AddWithValue("@g_MedicalRecordNumber_ID", AddGlogalAttributes(varxJobJob.eMedicalRecordNumber, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@c_ServiceDate", GetDatabaseValue(varxJobJob.eServiceDate.vDateTime))
+        myCmd.Parameters.AddWithValue("@g_ServiceDate_ID", AddGlogalAttributes(varxJobJob.eServiceDate, ObjConn, mvarFilingID))
+        myCmd.Parameters.AddWithValue("@c_Priority", GetDatabaseValue(varxJobJob.ePriority.vEnumeration))
+        myCmd.Parameters.AddWithValue("@g_Priority_ID", AddGlogalAttributes(varxJobJob.ePriority, ObjConn, mvarFilingID))
         myCmd.Parameters.AddWithValue("@g_Job_ID", strGAttJobID)
         myCmd.ExecuteNonQuery() '' create a instance of type Job.
 
         ''AudioFiles
-        fJb_AdFls(mvarFilingID, strJobID, varxJobJob, ObjConn) '' varxJobJob is passed for use in in this routine.
-
-        xJobJob = Nothing
+        fJob_AudioFiles(mvarFilingID, strJobID, varxJobJob, ObjConn) '' varxJobJob is passed for use in in this routine.
     End Sub
     Public Sub AddDataInMSAcessNewDesign(ByVal mvarFilingID As String, _
                             ByRef varxJobJob As xJobJob, _
@@ -541,9 +532,9 @@ Friend Class modAddDatabase
             End If
         Next
     End Sub
-    Public Function CreateID(ByVal strValue As String, ByVal strCount As Integer) As String
+    Public Function CreateID(ByVal strValue As String, ByVal iCount As Integer) As String
         ' Pads the count to at least three digits: ("AudioFile", 7) gives "AudioFile007". A count
         ' of 1234 gives "AudioFile1234", longer rather than cut.
-        CreateID = strValue & strCount.ToString.PadLeft(3, "0")
+        CreateID = strValue & iCount.ToString.PadLeft(3, "0")
     End Function
 End Class
