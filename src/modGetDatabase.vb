@@ -20,8 +20,8 @@ Friend Class modGetDatabase
         ' least one of them, so an empty FilingID fails too. On failure this throws rather than
         ' returning False, so callers never see a False result.
         Dim objRegExp As Regex = New Regex("^[a-zA-Z0-9_ .]+$")
-        Dim length As Match = objRegExp.Match(mvarFilingID)
-        If length.Success = False Then
+        Dim objMatch As Match = objRegExp.Match(mvarFilingID)
+        If objMatch.Success = False Then
             Throw New Exception(Me.strWrongFilingIDErrorMessage)
         End If
         Return True
@@ -213,16 +213,12 @@ ByRef ObjConn As OleDbConnection)
 
         Try
             Dim strQuery As String = ""
-            Dim cmdRetriveContent As New OleDbCommand()
-
-            Dim ObjJobJob As xJobJob = varxJobJob
 
             ' Job_AudioFiles is the link from a job to its AudioFiles groups. Each group then
             ' links through AudioFiles_AudioFile to its AudioFile rows, giving four query levels
             ' in all.
             strQuery = "Select * from Job_AudioFiles where [Job]=? Order By [AudioFiles]"
 
-            DSJob_AudioFiles = New DataSet()
             DSJob_AudioFiles = ExecuteQuery(strQuery, ObjConn, JobID)
 
             ' This method keeps its loop state in class fields, so two calls on one instance at
@@ -232,14 +228,12 @@ ByRef ObjConn As OleDbConnection)
 
 
                 strQuery = "Select * from [AudioFiles] where [Job]=? and [AudioFiles]=? Order By [AudioFiles]"
-                DSAudioFiles = New DataSet()
                 DSAudioFiles = ExecuteQuery(strQuery, ObjConn, JobID, AudioFilesID)
                 ' Every AudioFiles row writes its attributes to the same eAudioFiles object, so a
                 ' later row overwrites an earlier one. Only AudioFile rows add new entries.
-                objJob_AudioFiles = ObjJobJob.eAudioFiles
+                objJob_AudioFiles = varxJobJob.eAudioFiles
                 For Each DSAudioFilesRow In DSAudioFiles.Tables(0).Rows
 
-                    Dim ObjAudioFiles As xJobAudioFiles = objJob_AudioFiles
                     AudioFilesID = GetDataRowvalue(DSAudioFilesRow, "AudioFiles")
 
                     strGAttAudioFilesID = GetDataRowvalue(DSAudioFilesRow, "g_AudioFiles_ID")
@@ -248,7 +242,6 @@ ByRef ObjConn As OleDbConnection)
 
                     'CCreating Object of AudioFiles
                     strQuery = "Select * from AudioFiles_AudioFile where [Job]=? and [AudioFiles]=? Order By [AudioFile]"
-                    DSAudioFiles_AudioFile = New DataSet()
                     DSAudioFiles_AudioFile = ExecuteQuery(strQuery, ObjConn, JobID, AudioFilesID)
                     ' The "Order By [AudioFile]" clauses set the order in which entries are added
                     ' to eAudioFileCol.
@@ -256,14 +249,12 @@ ByRef ObjConn As OleDbConnection)
                         AudioFileID = GetDataRowvalue(DSAudioFiles_AudioFileRow, "AudioFile")
 
                         strQuery = "Select * from [AudioFile] where [Job]=? and [AudioFile]=? Order By [AudioFile]"
-                        DSAudioFile = New DataSet()
                         DSAudioFile = ExecuteQuery(strQuery, ObjConn, JobID, AudioFileID)
                         For Each DSAudioFileRow In DSAudioFile.Tables(0).Rows
                             Dim ObjAudioFile As xAudioFilesAudioFile
                             ' A new collection entry is added before any field is read. If a later
                             ' step throws, a partly filled entry remains in the collection.
-                            ObjAudioFile = ObjAudioFiles.eAudioFileCol.AddObject(New xAudioFilesAudioFile, "")
-                            Dim objAudioFiles_AudioFile As xAudioFilesAudioFile = ObjAudioFile
+                            ObjAudioFile = objJob_AudioFiles.eAudioFileCol.AddObject(New xAudioFilesAudioFile, "")
                             AudioFileID = GetDataRowvalue(DSAudioFileRow, "AudioFile")
 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_AudioFile_ID")
@@ -272,69 +263,69 @@ ByRef ObjConn As OleDbConnection)
 
                             'CCreating Object of File
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_File_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eFile, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eFile, ObjConn, strGAttAudioFileID)
 
                             If Not GetDataRowvalue(DSAudioFileRow, "c_File") Is Nothing Then
-                                objAudioFiles_AudioFile.eFile.vString = GetDataRowvalue(DSAudioFileRow, "c_File")
+                                ObjAudioFile.eFile.vString = GetDataRowvalue(DSAudioFileRow, "c_File")
                             End If
                             'CCreating object of Duration
 
 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_Duration_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eDuration, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eDuration, ObjConn, strGAttAudioFileID)
                             If Not GetDataRowvalue(DSAudioFileRow, "a_DurationUnit") Is Nothing Then
-                                objAudioFiles_AudioFile.eDuration.aUnit = GetDataRowvalue(DSAudioFileRow, "a_DurationUnit")
+                                ObjAudioFile.eDuration.aUnit = GetDataRowvalue(DSAudioFileRow, "a_DurationUnit")
                             End If
 
                             If Not GetDataRowvalue(DSAudioFileRow, "c_Duration") Is Nothing Then
                                 ' CLng throws on non-numeric text, and that ends the whole audio
                                 ' file load through the Catch below. Fractions round half to even:
                                 ' "12.5" gives 12 and "13.5" gives 14.
-                                objAudioFiles_AudioFile.eDuration.vPositiveInteger = CLng(GetDataRowvalue(DSAudioFileRow, "c_Duration"))
+                                ObjAudioFile.eDuration.vPositiveInteger = CLng(GetDataRowvalue(DSAudioFileRow, "c_Duration"))
                             End If
                             'CCreating object of Size
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_Size_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eSize, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eSize, ObjConn, strGAttAudioFileID)
                             If Not GetDataRowvalue(DSAudioFileRow, "a_SizeUnit") Is Nothing Then
-                                objAudioFiles_AudioFile.eSize.aUnit = GetDataRowvalue(DSAudioFileRow, "a_SizeUnit")
+                                ObjAudioFile.eSize.aUnit = GetDataRowvalue(DSAudioFileRow, "a_SizeUnit")
                             End If
 
                             If Not GetDataRowvalue(DSAudioFileRow, "c_Size") Is Nothing Then
-                                objAudioFiles_AudioFile.eSize.vPositiveInteger = CLng(GetDataRowvalue(DSAudioFileRow, "c_Size"))
+                                ObjAudioFile.eSize.vPositiveInteger = CLng(GetDataRowvalue(DSAudioFileRow, "c_Size"))
                             End If
                             'CCreating object of DictationTime
 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_DictationTime_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eDictationTime, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eDictationTime, ObjConn, strGAttAudioFileID)
                             If Not GetDataRowvalue(DSAudioFileRow, "c_DictationTime") Is Nothing Then
-                                objAudioFiles_AudioFile.eDictationTime.vTime = GetDataRowvalue(DSAudioFileRow, "c_DictationTime")
+                                ObjAudioFile.eDictationTime.vTime = GetDataRowvalue(DSAudioFileRow, "c_DictationTime")
                             End If
                             'CCreating object of DictationDate. 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_DictationDate_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eDictationDate, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eDictationDate, ObjConn, strGAttAudioFileID)
                             If Not GetDataRowvalue(DSAudioFileRow, "c_DictationDate") Is Nothing Then
-                                objAudioFiles_AudioFile.eDictationDate.vDate = GetDataRowvalue(DSAudioFileRow, "c_DictationDate")
+                                ObjAudioFile.eDictationDate.vDate = GetDataRowvalue(DSAudioFileRow, "c_DictationDate")
                             End If
                             'CCreating object of Path
 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_Path_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.ePath, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.ePath, ObjConn, strGAttAudioFileID)
 
                             If Not GetDataRowvalue(DSAudioFileRow, "c_Path") Is Nothing Then
-                                objAudioFiles_AudioFile.ePath.vString = GetDataRowvalue(DSAudioFileRow, "c_Path")
+                                ObjAudioFile.ePath.vString = GetDataRowvalue(DSAudioFileRow, "c_Path")
                             End If
                             'CCreating object of ID
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_ID_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eID, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eID, ObjConn, strGAttAudioFileID)
 
                             If Not GetDataRowvalue(DSAudioFileRow, "c_ID") Is Nothing Then
-                                objAudioFiles_AudioFile.eID.vString = GetDataRowvalue(DSAudioFileRow, "c_ID")
+                                ObjAudioFile.eID.vString = GetDataRowvalue(DSAudioFileRow, "c_ID")
                             End If
                             'CCreating object of DocumentID 
                             strGAttAudioFileID = GetDataRowvalue(DSAudioFileRow, "g_DocumentID_ID")
-                            SetGlogalAttributes(objAudioFiles_AudioFile.eDocumentID, ObjConn, strGAttAudioFileID)
+                            SetGlogalAttributes(ObjAudioFile.eDocumentID, ObjConn, strGAttAudioFileID)
                             If Not GetDataRowvalue(DSAudioFileRow, "c_DocumentID") Is Nothing Then
-                                objAudioFiles_AudioFile.eDocumentID.vString = GetDataRowvalue(DSAudioFileRow, "c_DocumentID")
+                                ObjAudioFile.eDocumentID.vString = GetDataRowvalue(DSAudioFileRow, "c_DocumentID")
                             End If
                         Next
 
@@ -344,7 +335,6 @@ ByRef ObjConn As OleDbConnection)
                 Next
 
             Next
-            ObjJobJob = Nothing
 
         Catch objException As Exception
             ' The message and stack trace are appended. The error is not rethrown, so the caller
@@ -393,13 +383,11 @@ ByRef ObjConn As OleDbConnection)
 
         strQuery = "Select * from [Job] where [Job]=?"
 
-        DSJob = New DataSet()
         DSJob = ExecuteQuery(strQuery, ObjConn, mvarFilingID)
         ' Typing this as Object makes the ePriority, eServiceDate and other members late-bound, so
-        ' a misspelled member fails only at run time. DJobRow below refers to this same object.
+        ' a misspelled member fails only at run time.
         Dim ObjJobJob As Object = varxJobJob
         For Each DSJobRow As DataRow In DSJob.Tables(0).Rows
-            Dim DJobRow As Object = ObjJobJob
             Dim tmpschemalocationvalue As String = ""
             tmpschemalocationvalue = GetDataRowvalue(DSJobRow, "p_SchemaLocation")
             ' GetDataRowvalue never returns "", so the Nothing test alone decides whether
@@ -418,62 +406,62 @@ ByRef ObjConn As OleDbConnection)
             fJob_AudioFiles(mvarFilingID, JobID, varxJobJob, ObjConn)
 
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_Priority_ID")
-            SetGlogalAttributes(DJobRow.ePriority, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.ePriority, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_Priority")) Is Nothing Then
-                DJobRow.ePriority.vEnumeration = GetDataRowvalue(DSJobRow, "c_Priority")
+                ObjJobJob.ePriority.vEnumeration = GetDataRowvalue(DSJobRow, "c_Priority")
             End If
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_ServiceDate_ID")
-            SetGlogalAttributes(DJobRow.eServiceDate, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.eServiceDate, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_ServiceDate")) Is Nothing Then
-                DJobRow.eServiceDate.vDateTime = GetDataRowvalue(DSJobRow, "c_ServiceDate")
+                ObjJobJob.eServiceDate.vDateTime = GetDataRowvalue(DSJobRow, "c_ServiceDate")
             End If
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_MedicalRecordNumber_ID")
-            SetGlogalAttributes(DJobRow.eMedicalRecordNumber, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.eMedicalRecordNumber, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "a_Suffix")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.aSuffix = GetDataRowvalue(DSJobRow, "a_Suffix")
+                ObjJobJob.eMedicalRecordNumber.aSuffix = GetDataRowvalue(DSJobRow, "a_Suffix")
             End If
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "a_Last")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.aLast = GetDataRowvalue(DSJobRow, "a_Last")
+                ObjJobJob.eMedicalRecordNumber.aLast = GetDataRowvalue(DSJobRow, "a_Last")
             End If
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "a_Middle")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.aMiddle = GetDataRowvalue(DSJobRow, "a_Middle")
+                ObjJobJob.eMedicalRecordNumber.aMiddle = GetDataRowvalue(DSJobRow, "a_Middle")
             End If
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "a_First")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.aFirst = GetDataRowvalue(DSJobRow, "a_First")
+                ObjJobJob.eMedicalRecordNumber.aFirst = GetDataRowvalue(DSJobRow, "a_First")
             End If
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "a_PatientID")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.aPatientID = GetDataRowvalue(DSJobRow, "a_PatientID")
+                ObjJobJob.eMedicalRecordNumber.aPatientID = GetDataRowvalue(DSJobRow, "a_PatientID")
             End If
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_MedicalRecordNumber")) Is Nothing Then
-                DJobRow.eMedicalRecordNumber.vString = GetDataRowvalue(DSJobRow, "c_MedicalRecordNumber")
+                ObjJobJob.eMedicalRecordNumber.vString = GetDataRowvalue(DSJobRow, "c_MedicalRecordNumber")
             End If
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_DictatorID_ID")
-            SetGlogalAttributes(DJobRow.eDictatorID, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.eDictatorID, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_DictatorID")) Is Nothing Then
-                DJobRow.eDictatorID.vString = GetDataRowvalue(DSJobRow, "c_DictatorID")
+                ObjJobJob.eDictatorID.vString = GetDataRowvalue(DSJobRow, "c_DictatorID")
             End If
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_DictatorName_ID")
-            SetGlogalAttributes(DJobRow.eDictatorName, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.eDictatorName, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_DictatorName")) Is Nothing Then
-                DJobRow.eDictatorName.vString = GetDataRowvalue(DSJobRow, "c_DictatorName")
+                ObjJobJob.eDictatorName.vString = GetDataRowvalue(DSJobRow, "c_DictatorName")
             End If
             strGAttJobID = GetDataRowvalue(DSJobRow, "g_Number_ID")
-            SetGlogalAttributes(DJobRow.eNumber, ObjConn, strGAttJobID)
+            SetGlogalAttributes(ObjJobJob.eNumber, ObjConn, strGAttJobID)
             'Get the value of the data row if not empty. 
             If Not (GetDataRowvalue(DSJobRow, "c_Number")) Is Nothing Then
                 ' The text is assigned through late binding, so its conversion to the property
                 ' type happens at run time and can throw here.
-                DJobRow.eNumber.vPositiveInteger = GetDataRowvalue(DSJobRow, "c_Number")
+                ObjJobJob.eNumber.vPositiveInteger = GetDataRowvalue(DSJobRow, "c_Number")
             End If
         Next
 
@@ -490,16 +478,16 @@ ByRef ObjConn As OleDbConnection)
             ByRef ObjConn As OleDbConnection, Optional ByVal objTransaction As OleDbTransaction = Nothing)
         ' The trailing comma yields an empty last entry, which the Length check skips.
         Dim strQuery As String = "Job,AudioFiles,AudioFile,AudioFiles_AudioFile,Job_AudioFiles,Attribute_Global,"
-        Dim ary As String() = strQuery.Split(","c)
+        Dim strArrTableNames As String() = strQuery.Split(","c)
         strQuery = ""
-        For Each term As String In ary
-            If term.Length > 0 Then
+        For Each sTableName As String In strArrTableNames
+            If sTableName.Length > 0 Then
                 Dim strValue As String
-                If term = "Attribute_Global" Then
+                If sTableName = "Attribute_Global" Then
                     ' Attribute_Global rows have no Job column, so they are matched by a
                     ' GlobalAttId prefix. Through OLE DB, "%" matches any run of characters and
                     ' "_" matches any single character.
-                    strQuery = "Delete * from [" & term & "] where  GlobalAttId like ?" & _
+                    strQuery = "Delete * from [" & sTableName & "] where  GlobalAttId like ?" & _
                                " and not exists (select * from [Job] where GlobalAttId in (g_Job_ID,g_Number_ID,g_DictatorName_ID,g_DictatorID_ID,g_MedicalRecordNumber_ID,g_ServiceDate_ID,g_Priority_ID))" & _
                                " and not exists (select * from [AudioFiles] where GlobalAttId = g_AudioFiles_ID)" & _
                                " and not exists (select * from [AudioFile] where GlobalAttId in (g_AudioFile_ID,g_DocumentID_ID,g_ID_ID,g_Path_ID,g_DictationDate_ID,g_DictationTime_ID,g_Size_ID,g_Duration_ID,g_File_ID))"
@@ -510,7 +498,7 @@ ByRef ObjConn As OleDbConnection)
                     ' FilingID gives "%", which matches every row that no filing names.
                     strValue = mvarFilingID & "%"
                 Else
-                    strQuery = "Delete * from [" & term & "] where  Job =?"
+                    strQuery = "Delete * from [" & sTableName & "] where  Job =?"
                     strValue = If(mvarFilingID, "")
                 End If
                 Dim cmdDeletecontent As New OleDbCommand(strQuery, ObjConn)
@@ -529,10 +517,10 @@ ByRef ObjConn As OleDbConnection)
 
     End Sub
     ' Function for giving IDs to the objects. 
-    Public Function CreateID(ByVal strValue As String, ByVal strCount As Integer) As String
+    Public Function CreateID(ByVal strValue As String, ByVal iCount As Integer) As String
 
         ' The count is zero-padded to at least three digits: ("AF", 7) gives "AF007". Larger
         ' counts are not cut short: ("AF", 1234) gives "AF1234".
-        CreateID = strValue & strCount.ToString.PadLeft(3, "0"c)
+        CreateID = strValue & iCount.ToString.PadLeft(3, "0"c)
     End Function
 End Class
