@@ -27,7 +27,7 @@ Public Class xAudioFileDictationDate
     ''' </summary>
     Public Shared mLstxAudioFileDictationDate As List(Of KeyValuePair(Of String, Object))
 
-#Region " "
+#Region " XML Framework Scaffolding "
     Public ReadOnly Property ClsNamespace() As String
         Get
             Return mvarClsNamespace
@@ -120,20 +120,20 @@ Public Class xAudioFileDictationDate
         mvarXMLDOM = New System.Xml.XmlDocument
     End Sub
 
-#Region "/XML"
+#Region " XML Generation "
     Private Sub GenerateXML()
 
         Call InitElement()
 
-        Dim iPropertyNode As System.Xml.XmlNode
+        Dim oNode As System.Xml.XmlNode
 
-        Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
+        Dim oNodeList As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
-            mvarXMLElement.RemoveChild(iPropertyNode)
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
+            mvarXMLElement.RemoveChild(oNode)
         Next
 
-        vAll = Nothing
+        oNodeList = Nothing
 
     End Sub
     Private Sub LoadNodes()
@@ -141,13 +141,12 @@ Public Class xAudioFileDictationDate
         mvarXMLElement = mvarXMLDOM.DocumentElement
 
     End Sub
-#End Region 'XML/
+#End Region
 
-#Region " "
+#Region " Properties "
 
 
     Public Property aID() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -165,7 +164,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aClass() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -181,7 +179,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aAlias() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -197,7 +194,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aKey() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -213,7 +209,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aKeyCase() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -242,7 +237,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aType() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -258,7 +252,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property aSubtype() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -274,7 +267,6 @@ Public Class xAudioFileDictationDate
         End Set
     End Property
     Public Property ahref() As Object
-        'header.entry
         Get
 
             Call InitElement()

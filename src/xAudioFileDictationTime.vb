@@ -26,7 +26,7 @@ Public Class xAudioFileDictationTime
     ''' </summary>
     Public Shared mLstxAudioFileDictationTime As List(Of KeyValuePair(Of String, Object))
 
-#Region " "
+#Region " XML Framework Scaffolding "
     Public ReadOnly Property ClsNamespace() As String
         Get
             Return mvarClsNamespace
@@ -116,20 +116,20 @@ Public Class xAudioFileDictationTime
         mvarXMLDOM = New System.Xml.XmlDocument
     End Sub
 
-#Region "/XML"
+#Region " XML Generation "
     Private Sub GenerateXML()
 
         Call InitElement()
 
-        Dim iPropertyNode As System.Xml.XmlNode
+        Dim oNode As System.Xml.XmlNode
 
-        Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
+        Dim oNodeList As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
-            mvarXMLElement.RemoveChild(iPropertyNode)
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
+            mvarXMLElement.RemoveChild(oNode)
         Next
 
-        vAll = Nothing
+        oNodeList = Nothing
 
     End Sub
     Private Sub LoadNodes()
@@ -137,13 +137,12 @@ Public Class xAudioFileDictationTime
         mvarXMLElement = mvarXMLDOM.DocumentElement
 
     End Sub
-#End Region 'XML/
+#End Region
 
-#Region " "
+#Region " Properties "
 
 
     Public Property aID() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -161,7 +160,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aClass() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -177,7 +175,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aAlias() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -193,7 +190,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aKey() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -209,7 +205,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aKeyCase() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -238,7 +233,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aType() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -254,7 +248,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property aSubtype() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -270,7 +263,6 @@ Public Class xAudioFileDictationTime
         End Set
     End Property
     Public Property ahref() As Object
-        'header.entry
         Get
 
             Call InitElement()

@@ -25,7 +25,7 @@ Public Class xAudioFileSize
     ''' </summary>
     Public Shared mLstxAudioFileSize As List(Of KeyValuePair(Of String, Object))
 
-#Region " "
+#Region " XML Framework Scaffolding "
     Public ReadOnly Property ClsNamespace() As String
         Get
             Return mvarClsNamespace
@@ -115,20 +115,20 @@ Public Class xAudioFileSize
         mvarXMLDOM = New System.Xml.XmlDocument
     End Sub
 
-#Region "/XML"
+#Region " XML Generation "
     Private Sub GenerateXML()
 
         Call InitElement()
 
-        Dim iPropertyNode As System.Xml.XmlNode
+        Dim oNode As System.Xml.XmlNode
 
-        Dim vAll As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
+        Dim oNodeList As System.Xml.XmlNodeList = mvarXMLElement.SelectNodes("./*")
 
-        For Each iPropertyNode In vAll.Cast(Of System.Xml.XmlNode).ToList
-            mvarXMLElement.RemoveChild(iPropertyNode)
+        For Each oNode In oNodeList.Cast(Of System.Xml.XmlNode).ToList
+            mvarXMLElement.RemoveChild(oNode)
         Next
 
-        vAll = Nothing
+        oNodeList = Nothing
 
     End Sub
     Private Sub LoadNodes()
@@ -136,16 +136,15 @@ Public Class xAudioFileSize
         mvarXMLElement = mvarXMLDOM.DocumentElement
 
     End Sub
-#End Region 'XML/
+#End Region
 
-#Region " "
+#Region " Properties "
 
 
     ''' <summary>
     ''' No check is made on the value; it is stored and logged as passed.
     ''' </summary>
     Public Property aUnit() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -163,7 +162,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aID() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -179,7 +177,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aClass() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -195,7 +192,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aAlias() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -211,7 +207,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aKey() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -227,7 +222,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aKeyCase() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -256,7 +250,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aType() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -272,7 +265,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property aSubtype() As Object
-        'header.entry
         Get
 
             Call InitElement()
@@ -288,7 +280,6 @@ Public Class xAudioFileSize
         End Set
     End Property
     Public Property ahref() As Object
-        'header.entry
         Get
 
             Call InitElement()

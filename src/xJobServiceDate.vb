@@ -88,7 +88,7 @@ Public Class xJobServiceDate
 		mLstxJobServiceDate = New Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, Object))
 	End Sub
 #End Region
-#Region "GenerateXMLDOMNode()"
+#Region "InitDOM()"
 	Private Sub InitDOM()
 		mvarXMLDOM = New System.Xml.XmlDocument
 	End Sub
