@@ -213,14 +213,14 @@ Public Class xJobJob
         End If
     End Function
     Public Overloads Function ValidateQuick(ByVal XmlPath As String, ByVal ShemaLocation As String, ByVal Method As ValidateQuickMethod, ByRef SchemaException As XmlSchemaException) As Boolean
-        Dim mNewMethod As String = ""
+        Dim strMethod As String = ""
         Select Case Method
             Case ValidateQuickMethod.DOM
-                mNewMethod = "DOM"
+                strMethod = "DOM"
             Case ValidateQuickMethod.SAX
-                mNewMethod = "SAX"
+                strMethod = "SAX"
         End Select
-        SchemaException = ValidateQuickForMethod(XmlPath, ShemaLocation, mNewMethod)
+        SchemaException = ValidateQuickForMethod(XmlPath, ShemaLocation, strMethod)
         ' A Method value other than DOM or SAX is passed on as an empty method name.
         If SchemaException.Message = "Success" Then
 
