@@ -553,8 +553,8 @@ Public Class xJobJob
             'do nothing
         Else
             ' An existing child object is reused and reloaded. A child whose element is absent
-            ' keeps its previous contents, which is why Load and LoadXML clear all children first
-            ' and LoadXMLNode does not.
+            ' keeps its previous contents, which is why Load, LoadXML and LoadXMLNode clear all
+            ' children first.
             If mvareNumber Is Nothing Then mvareNumber = New xJobNumber
             mvareNumber.LoadXMLNode(ocXMLNode)
             ocXMLNode = Nothing
